@@ -1,0 +1,16 @@
+Public Class ctrlTransparentLabel
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call
+        SetStyle(ControlStyles.SupportsTransparentBackColor, True)
+        ' A transparent BackColor is accepted only after this style is set.
+        BackColor = Color.Transparent
+
+    End Sub
+
+End Class
