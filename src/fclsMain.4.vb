@@ -415,7 +415,7 @@ Partial Public Class fclsMain
 
         strDisplayPadFileName = "NorlaNor Concerto Control IDD.pdf"
         QualifyFileName(strDisplayPadFileName, g_intFileType.Documentation)
-        mnuHelpInstallation.Enabled = IO.File.Exists(strDisplayPadFileName)
+        mnuHelpSerialInterface.Enabled = IO.File.Exists(strDisplayPadFileName)
     End Sub
 
 
@@ -790,11 +790,11 @@ Partial Public Class fclsMain
             "Delete IR Library", MessageBoxButtons.YesNo, MessageBoxIcon.Question, _
             MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
             strFileName = objIRCodeFile.FileName
-            ' The stored name is qualified to the library folder before deletion. GetLibrary then
+            ' The stored name is qualified to the library folder before deletion. LoadLibrary then
             ' rebuilds the in-memory library from what remains.
             QualifyFileName(strFileName, g_intFileType.Library)
             IO.File.Delete(strFileName)
-            GetLibrary()
+            LoadLibrary()
             LibraryInit()
         End If
     End Sub
