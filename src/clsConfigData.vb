@@ -1683,7 +1683,7 @@ Public Class clsConfigData
             ' image.
             Array.Sort(arrstrMPU_FirmwareImages)
             strMPU_CurrentFirmwareImage = arrstrMPU_FirmwareImages(arrstrMPU_FirmwareImages.GetUpperBound(0))
-            m_intFirmwareMPU_Version = (CInt(strMPU_CurrentFirmwareImage.Substring(10, 1)) * &H100 + CInt(strMPU_CurrentFirmwareImage.Substring(12, 2)))
+            m_intFirmwareMPU_Version = (CInt(strMPU_CurrentFirmwareImage.Substring(14, 1)) * &H100 + CInt(strMPU_CurrentFirmwareImage.Substring(16, 2)))
             QualifyFileName(strMPU_CurrentFirmwareImage, g_intFileType.Firmware)
             fsMPU = New IO.FileStream(strMPU_CurrentFirmwareImage, IO.FileMode.Open, IO.FileAccess.Read)
             bwMPU = New IO.BinaryReader(fsMPU)
@@ -1704,7 +1704,7 @@ Public Class clsConfigData
             Next
             Array.Sort(arrstrDPD_FirmwareImages)
             strDPD_CurrentFirmwareImage = arrstrDPD_FirmwareImages(arrstrDPD_FirmwareImages.GetUpperBound(0))
-            m_intFirmwareDPD_Version = (CInt(strDPD_CurrentFirmwareImage.Substring(10, 1)) * &H100 + CInt(strDPD_CurrentFirmwareImage.Substring(12, 2)))
+            m_intFirmwareDPD_Version = (CInt(strDPD_CurrentFirmwareImage.Substring(14, 1)) * &H100 + CInt(strDPD_CurrentFirmwareImage.Substring(16, 2)))
             QualifyFileName(strDPD_CurrentFirmwareImage, g_intFileType.Firmware)
             fsDPD = New IO.FileStream(strDPD_CurrentFirmwareImage, IO.FileMode.Open, IO.FileAccess.Read)
             bwDPD = New IO.BinaryReader(fsDPD)

@@ -827,7 +827,7 @@ Public Class clsIRCaptureBoard
         Array.Sort(strFiles)
 
         strFirmware = strFiles(strFiles.GetUpperBound(0))
-        intFileVer = CInt(strFirmware.Substring(11, 1)) * 100 + CInt(strFirmware.Substring(13, 2))
+        intFileVer = CInt(strFirmware.Substring(15, 1)) * 100 + CInt(strFirmware.Substring(17, 2))
         If intFileVer <= m_intFirmwareVersion Then
             Return False
         End If

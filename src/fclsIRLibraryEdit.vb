@@ -745,12 +745,12 @@ Public Class fclsIRLibraryEdit
             objMsg.Attachments.Add(objFile)
 
             ' The SMTP server is chosen by whether this machine's DNS host name ends with the
-            ' internal domain.
+            ' internal domain; elsewhere the SmtpServer setting names it.
             objDnsHost = Dns.GetHostByName(Dns.GetHostName)
             If objDnsHost.HostName.EndsWith("corp.example") Then
                 SmtpMail.SmtpServer = "mailsrv.corp.example"
             Else
-                SmtpMail.SmtpServer = "203.0.113.25"
+                SmtpMail.SmtpServer = CStr(g_keyUser.GetValue("SmtpServer", "203.0.113.25"))
             End If
 
             Try

@@ -101,7 +101,9 @@ Partial Public Class fclsMain
 
         UpdateTitle()
 
-        ' Selecting the IR Library tab runs SetupTabs through SelectedIndexChanged.
+        ' Selecting the IR Library tab runs SetupTabs through SelectedIndexChanged; when that tab
+        ' is already selected, SetupTabs is run here.
+        If tclMain.SelectedIndex = 1 Then SetupTabs()
         tclMain.SelectedIndex = 1
     End Sub
 
