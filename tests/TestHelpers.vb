@@ -35,7 +35,8 @@ Friend Module TestHelpers
     End Sub
 
     ''' <summary>
-    ''' Runs objAction on the next visible form that objMatch accepts, once it is open.
+    ''' Runs objAction on the next visible form that objMatch accepts, once it is open and its
+    ''' message loop is idle (a dialog's Load is then over).
     ''' </summary>
     Public Sub Answer(ByVal objMatch As Func(Of Form, Boolean), ByVal objAction As Action(Of Form))
         Dim tmrAnswer As New Timer With {.Interval = 50}
@@ -45,7 +46,12 @@ Friend Module TestHelpers
                     If frmOpen.Visible AndAlso objMatch(frmOpen) Then
                         tmrAnswer.Stop()
                         tmrAnswer.Dispose()
-                        objAction(frmOpen)
+                        Dim objIdle As EventHandler = Nothing
+                        objIdle = Sub()
+                                      RemoveHandler Application.Idle, objIdle
+                                      objAction(frmOpen)
+                                  End Sub
+                        AddHandler Application.Idle, objIdle
                         Exit For
                     End If
                 Next

@@ -2,7 +2,7 @@
 ''' STAND-IN for the two serial devices, which cannot be had here: it plays the controller or the
 ''' Learning Station (IR capture unit) on a TCP port of this machine, where the wsc32 stand-in's
 ''' COMn variable points, answering the protocol that clsConcerto and clsIRCaptureBoard speak with
-''' data from files the user gives. It takes one connection after another.
+''' data from files the user gives. Each connection is served on its own.
 '''   DeviceStandIn.exe controller PORT IMAGE-FILE
 '''   DeviceStandIn.exe learning PORT CAPTURES-FILE [VERSION [VERSION-AFTER-UPDATE]]
 ''' </summary>
@@ -41,15 +41,22 @@ Public Class clsDevice
 
     Private Sub Serve()
         Do
-            Using objClient As Net.Sockets.TcpClient = m_objListener.AcceptTcpClient()
-                objClient.NoDelay = True
-                Try
-                    Converse(objClient.GetStream())
-                Catch ex As Exception
-                    Console.WriteLine("connection ended: " & ex.Message)
-                End Try
-            End Using
+            Dim objClient As Net.Sockets.TcpClient = m_objListener.AcceptTcpClient()
+            Dim objThread As New Threading.Thread(Sub() Converse(objClient))
+            objThread.IsBackground = True
+            objThread.Start()
         Loop
+    End Sub
+
+    Private Sub Converse(ByVal objClient As Net.Sockets.TcpClient)
+        Using objClient
+            objClient.NoDelay = True
+            Try
+                Converse(objClient.GetStream())
+            Catch ex As Exception
+                Console.WriteLine("connection ended: " & ex.Message)
+            End Try
+        End Using
     End Sub
 
     ''' <summary>
@@ -218,14 +225,17 @@ Public Class clsDevice
             intCRC = CalcCRC(bytBlock, cm_intBlockSize)
             If bytBlock(cm_intBlockSize) = (intCRC And &HFF) And bytBlock(cm_intBlockSize + 1) = (intCRC >> 8) Then
                 Array.Copy(bytBlock, 0, bytImage, intBlock * cm_intBlockSize, cm_intBlockSize)
-                objStream.WriteByte(cm_bytAck)
                 intBlock += 1
+                ' The image is stored before the last block is acknowledged.
+                If intBlock = intCount Then
+                    IO.File.WriteAllBytes(m_strFile, bytImage)
+                    Console.WriteLine("controller: configuration of " & intCount & " blocks stored in " & m_strFile)
+                End If
+                objStream.WriteByte(cm_bytAck)
             Else
                 objStream.WriteByte(cm_bytNak)
             End If
         Loop
-        IO.File.WriteAllBytes(m_strFile, bytImage)
-        Console.WriteLine("controller: configuration of " & intCount & " blocks stored in " & m_strFile)
     End Sub
 
 #End Region
