@@ -68,7 +68,7 @@ Friend Module TestHelpers
     ''' </summary>
     Public Function AnswerMessage(ByVal strCaption As String, ByVal strButton As String) As Func(Of String)
         Dim strText As String = Nothing
-        Answer(strCaption, _
+        Answer(Function(frmOpen) frmOpen.Text = strCaption AndAlso frmOpen.GetType().Assembly Is GetType(Form).Assembly, _
             Sub(frmBox)
                 strText = String.Join(vbLf, AllControls(frmBox).Select(Function(ctl) ctl.Text)) & TextOf(frmBox)
                 Press(frmBox, strButton)
