@@ -73,7 +73,7 @@ Public Class LibraryTests
         g_objMain.btnIRLibraryDelete.PerformClick()
         Assert.True(IO.File.Exists(strProtected))
 
-        g_objMain.lvwIRlibrary.Items(1).Selected = True
+        SelectOnly(g_objMain.lvwIRlibrary, 1)
         AnswerMessage("Delete IR Library", "Yes")
         g_objMain.btnIRLibraryDelete.PerformClick()
         Assert.False(IO.File.Exists(IO.Path.Combine(BaseFolder("IR Library"), "ACME.CD200.nci")))
@@ -120,17 +120,17 @@ Public Class LibraryTests
         Assert.Equal(intCount + 1, objFile.CodeCount)
         Assert.Equal("MY CODE", objFile.IRCodes(intCount).strFunction)
 
-        frmEdit.lvwEdit.Items(intCount).Selected = True
+        SelectOnly(frmEdit.lvwEdit, intCount)
         frmEdit.btnDelete.PerformClick()
         Assert.Equal(intCount, objFile.CodeCount)
 
-        frmEdit.lvwEdit.Items(0).Selected = True
+        SelectOnly(frmEdit.lvwEdit, 0)
         Dim mnuPlay As MenuItem = frmEdit.mnuKey.MenuItems.Cast(Of MenuItem)().First(Function(mnuItem) mnuItem.Text = "Play")
         mnuPlay.PerformClick()
         Assert.Equal(g_bytDisplayPadKey.Play, objFile.IRCodes(0).bytDefaultKey)
         Assert.Equal("Play", frmEdit.lvwEdit.Items(0).SubItems(5).Text)
 
-        frmEdit.lvwEdit.Items(1).Selected = True
+        SelectOnly(frmEdit.lvwEdit, 1)
         Raise(frmEdit, "mnuKey_Popup")
         Assert.False(mnuPlay.Enabled)
         Assert.True(frmEdit.mnuKey.MenuItems.Cast(Of MenuItem)().First(Function(mnuItem) mnuItem.Text = "Stop").Enabled)

@@ -115,6 +115,14 @@ Friend Module TestHelpers
             .Invoke(objTarget, New Object() {objTarget, If(objArgs, EventArgs.Empty)})
     End Sub
 
+    ''' <summary>
+    ''' Selects one row of a list, as a click does.
+    ''' </summary>
+    Public Sub SelectOnly(ByVal lvwList As ListView, ByVal intIndex As Integer)
+        lvwList.SelectedItems.Clear()
+        lvwList.Items(intIndex).Selected = True
+    End Sub
+
     Public Function ConfigPath(ByVal strName As String) As String
         Return IO.Path.Combine(BaseFolder("Configurations"), strName & ".cfg")
     End Function
