@@ -585,9 +585,10 @@ Partial Public Class fclsMain
     Private Sub LibraryInit()
         ' This sub generates the list of IR codes
 
-        ' Initially disable edit/delete buttons
+        ' Initially disable edit/delete/copy buttons
         btnIRLibraryDelete.Enabled = False
         btnIRLibraryEdit.Enabled = False
+        btnIRLibraryCopy.Enabled = False
 
         Dim intSelectedIndex As Integer
         Dim lvwItemSelected As ListViewItem
