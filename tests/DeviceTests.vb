@@ -23,7 +23,7 @@ Public Class DeviceTests
     ''' A captures file whose lines are a two-packet capture of each packet given, 3000 ticks apart.
     ''' </summary>
     Private Shared Function Captures(ByVal ParamArray intPackets()() As Integer) As String
-        Dim strFile As String = IO.Path.GetTempFileName()
+        Dim strFile As String = IO.Path.Combine(BaseFolder("StandIn"), "captures" & Now.Ticks & ".txt")
         Dim objLines As New List(Of String) From {"carrier 191"}
         For Each intPacket() As Integer In intPackets
             objLines.Add(String.Join(" ", intPacket) & " 3000 " & String.Join(" ", intPacket) & " 3000 21")
@@ -62,8 +62,7 @@ Public Class DeviceTests
 
     <Fact>
     Public Sub UpdateSystemSendsTheConfigurationThatRetrieveReadsBack()
-        Dim strImage As String = IO.Path.GetTempFileName()
-        IO.File.Delete(strImage)
+        Dim strImage As String = IO.Path.Combine(BaseFolder("StandIn"), "controller.img")
         StartDevice("COM1", "controller", strImage)
         MakeConfiguration("STUDY")
 
@@ -89,7 +88,7 @@ Public Class DeviceTests
 
     <Fact>
     Public Sub RetrieveFromAnErasedControllerLeavesNoConfiguration()
-        StartDevice("COM1", "controller", IO.Path.Combine(IO.Path.GetTempPath(), "no-such-image.img"))
+        StartDevice("COM1", "controller", IO.Path.Combine(BaseFolder("StandIn"), "erased.img"))
         g_objMain.btnStartRetrieve.PerformClick()
         Assert.Null(g_objConfigData)
         Assert.Equal(0, g_objMain.tclMain.SelectedIndex)
@@ -109,7 +108,7 @@ Public Class DeviceTests
 
     <Fact>
     Public Sub AboutShowsTheVersionsOfBothDevices()
-        StartDevice("COM1", "controller", IO.Path.GetTempFileName())
+        StartDevice("COM1", "controller", IO.Path.Combine(BaseFolder("StandIn"), "controller.img"))
         StartDevice("COM2", "learning", Captures(cm_intPacket))
         Dim strHardware As String = Nothing
         ' The versions are read while the About box loads, after it is visible.
@@ -128,7 +127,7 @@ Public Class DeviceTests
         StartDevice("COM2", "learning", Captures(cm_intPacket))
         Dim objBoard As New clsIRCaptureBoard
         Assert.True(objBoard.Open())
-        Dim bytPacket1(), bytPacket2() As Byte
+        Dim bytPacket1() As Byte = Nothing, bytPacket2() As Byte = Nothing
         Dim intDead1, intDead2 As Integer
         Assert.True(objBoard.GetCode(bytPacket1, intDead1, bytPacket2, intDead2))
         Assert.Equal(Bytes(cm_intPacket), bytPacket1)
@@ -139,6 +138,53 @@ Public Class DeviceTests
         Assert.True(objBoard.GetCarrier(bytDivisor))
         Assert.Equal(CByte(191), bytDivisor)
         objBoard.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ACaptureWithAWrongCRCIsRefused()
+        Dim objListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        objListener.Start()
+        Environment.SetEnvironmentVariable("COM2", "127.0.0.1:" & CType(objListener.LocalEndpoint, Net.IPEndPoint).Port)
+        Dim objCapture As New List(Of Byte)
+        Dim intStamp As Integer = 0
+        For Each intTime As Integer In cm_intPacket.Concat({3000}).Concat(cm_intPacket).Concat({3000, 21})
+            intStamp += intTime
+            objCapture.AddRange({CByte(intStamp And &HFF), CByte(intStamp >> 8)})
+        Next
+        objCapture.AddRange({&HFF, &HFF})
+        Dim intCRC As Integer = clsExternalComm.CalcCRC(objCapture.ToArray()) Xor 1
+        objCapture.AddRange({CByte(intCRC And &HFF), CByte(intCRC >> 8)})
+        ' A unit that answers as the Learning Station but spoils the CRC of its capture.
+        Dim objThread As New Threading.Thread( _
+            Sub()
+                Using objClient As Net.Sockets.TcpClient = objListener.AcceptTcpClient()
+                    Dim objStream As Net.Sockets.NetworkStream = objClient.GetStream()
+                    Dim strCommand As String = ""
+                    Do
+                        Dim intByte As Integer = objStream.ReadByte()
+                        If intByte < 0 Then Exit Do
+                        strCommand &= ChrW(intByte)
+                        Dim bytReply() As Byte = {}
+                        If strCommand.EndsWith("CM1") Then bytReply = Text.Encoding.ASCII.GetBytes("LSI1")
+                        If strCommand.EndsWith("CM2") Then bytReply = Text.Encoding.ASCII.GetBytes("171 ")
+                        If strCommand.EndsWith("CM4") Then
+                            objStream.Write({Asc("O"c), Asc("K"c)}, 0, 2)
+                            Threading.Thread.Sleep(300)
+                            bytReply = objCapture.ToArray()
+                        End If
+                        objStream.Write(bytReply, 0, bytReply.Length)
+                    Loop
+                End Using
+            End Sub) With {.IsBackground = True}
+        objThread.Start()
+
+        Dim objBoard As New clsIRCaptureBoard
+        Assert.True(objBoard.Open())
+        Dim bytPacket1() As Byte = Nothing, bytPacket2() As Byte = Nothing
+        Dim intDead1, intDead2 As Integer
+        Assert.False(objBoard.GetCode(bytPacket1, intDead1, bytPacket2, intDead2))
+        objBoard.Close()
+        objListener.Stop()
     End Sub
 
     <Fact>

@@ -13,7 +13,7 @@ Friend Module TestHelpers
     End Function
 
     Public Sub Reset()
-        For Each strFolder As String In New String() {"Configurations", "IR Library", "Firmware"}
+        For Each strFolder As String In New String() {"Configurations", "IR Library", "Firmware", "StandIn"}
             IO.Directory.CreateDirectory(BaseFolder(strFolder))
             For Each strFile As String In IO.Directory.GetFiles(BaseFolder(strFolder))
                 IO.File.SetAttributes(strFile, IO.FileAttributes.Normal)
