@@ -215,6 +215,24 @@ Public Class DeviceTests
 
     <Fact>
     Public Sub ANonTogglingRemoteIsRecordedInTwoPresses()
+        StartDevice("COM2", "learning", Captures(cm_intPacket))
+        Dim objFile As clsIRCodeFile = NewLibrary("ACME", "TV2", g_bytStandardComponentType.Television)
+        Dim objCode As clsIRCodeFile.clsIRCode = objFile.IRCodes(0)
+        Dim frmEdit As New fclsIRLibraryEdit
+        frmEdit.Init(objFile)
+        frmEdit.Show()
+        frmEdit.lvwEdit.Items(0).Selected = True
+        Answer(Function(frmOpen) TypeOf frmOpen Is fclsIRLibraryEditRecord, _
+            Sub(frmOpen) CType(frmOpen, fclsIRLibraryEditRecord).btnRecord.PerformClick())
+        frmEdit.btnRecord.PerformClick()
+        Assert.Equal(Bytes(cm_intPacket), objCode.bytPacket2)
+        Assert.Null(objCode.bytTogglePacket2)
+        Assert.Equal(g_bytCodeToggle.No, objFile.Toggle)
+        frmEdit.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ASecondPressThatDiffersFailsTheRecording()
         StartDevice("COM2", "learning", Captures(cm_intPacket, cm_intTogglePacket))
         Dim objFile As clsIRCodeFile = NewLibrary("ACME", "TV2", g_bytStandardComponentType.Television)
         Dim objCode As clsIRCodeFile.clsIRCode = objFile.IRCodes(0)
