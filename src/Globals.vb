@@ -294,7 +294,6 @@ Public Module Globals
 #Region " Start "
 
     Public Sub Main(ByVal strArgs() As String)
-        Application.EnableVisualStyles()
         g_keyUser = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\NorlaNor\Concerto Configurator")
         g_boolSlowSend = CBool(g_keyUser.GetValue("SlowSend", False))
         LoadLibrary()

@@ -196,10 +196,7 @@ Public Class DeviceTests
         objFile.Write("")
         Dim objCode As clsIRCodeFile.clsIRCode = objFile.IRCodes(0)
 
-        Dim frmEdit As New fclsIRLibraryEdit
-        frmEdit.Init(objFile)
-        frmEdit.Show()
-        frmEdit.lvwEdit.Items(0).Selected = True
+        Dim frmEdit As fclsIRLibraryEdit = OpenEditor(objFile)
         Answer(Function(frmOpen) TypeOf frmOpen Is fclsIRLibraryEditRecord, _
             Sub(frmOpen) CType(frmOpen, fclsIRLibraryEditRecord).btnRecord.PerformClick())
         frmEdit.btnRecord.PerformClick()
@@ -218,10 +215,7 @@ Public Class DeviceTests
         StartDevice("COM2", "learning", Captures(cm_intPacket))
         Dim objFile As clsIRCodeFile = NewLibrary("ACME", "TV2", g_bytStandardComponentType.Television)
         Dim objCode As clsIRCodeFile.clsIRCode = objFile.IRCodes(0)
-        Dim frmEdit As New fclsIRLibraryEdit
-        frmEdit.Init(objFile)
-        frmEdit.Show()
-        frmEdit.lvwEdit.Items(0).Selected = True
+        Dim frmEdit As fclsIRLibraryEdit = OpenEditor(objFile)
         Answer(Function(frmOpen) TypeOf frmOpen Is fclsIRLibraryEditRecord, _
             Sub(frmOpen) CType(frmOpen, fclsIRLibraryEditRecord).btnRecord.PerformClick())
         frmEdit.btnRecord.PerformClick()
@@ -236,10 +230,7 @@ Public Class DeviceTests
         StartDevice("COM2", "learning", Captures(cm_intPacket, cm_intTogglePacket))
         Dim objFile As clsIRCodeFile = NewLibrary("ACME", "TV2", g_bytStandardComponentType.Television)
         Dim objCode As clsIRCodeFile.clsIRCode = objFile.IRCodes(0)
-        Dim frmEdit As New fclsIRLibraryEdit
-        frmEdit.Init(objFile)
-        frmEdit.Show()
-        frmEdit.lvwEdit.Items(0).Selected = True
+        Dim frmEdit As fclsIRLibraryEdit = OpenEditor(objFile)
         ' The second press plays the other capture, so the recording does not match and fails.
         Dim strDirections As String = Nothing
         Answer(Function(frmOpen) TypeOf frmOpen Is fclsIRLibraryEditRecord, _
@@ -265,10 +256,7 @@ Public Class DeviceTests
         objCode.intPacket2DeadTime = 3000
         objCode.bytRepeat = 1
         objFile.Write("")
-        Dim frmEdit As New fclsIRLibraryEdit
-        frmEdit.Init(objFile)
-        frmEdit.Show()
-        frmEdit.lvwEdit.Items(0).Selected = True
+        Dim frmEdit As fclsIRLibraryEdit = OpenEditor(objFile)
         AnswerMessage("IR Library Code Test Results", "Yes")
         Answer(Function(frmOpen) TypeOf frmOpen Is fclsIRLibraryEditTest, _
             Sub(frmOpen)

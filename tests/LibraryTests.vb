@@ -15,14 +15,6 @@ Public Class LibraryTests
         g_objMain.mnuViewIRLibrary.PerformClick()
     End Sub
 
-    Private Shared Function OpenEditor(ByVal objFile As clsIRCodeFile) As fclsIRLibraryEdit
-        Dim frmEdit As New fclsIRLibraryEdit
-        frmEdit.Init(objFile)
-        frmEdit.Show()
-        frmEdit.lvwEdit.Items(0).Selected = True
-        Return frmEdit
-    End Function
-
     <Fact>
     Public Sub AddNewStartsWithTheStandardFunctionsOfItsType()
         ShowLibraryTab()

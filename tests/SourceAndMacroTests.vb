@@ -108,7 +108,7 @@ Public Class SourceAndMacroTests
 
         ' A click on the Stop hot spot selects its row; a double click edits it.
         Dim objStop As Object = g_objMain.hotMacrosStop
-        g_objMain.GetType().GetMethod("hotMacrosX_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g_objMain, New Object() {objStop, EventArgs.Empty})
+        CallPrivate(g_objMain, "hotMacrosX_Click", objStop, EventArgs.Empty)
         Assert.Equal(CInt(g_bytDisplayPadKey.Stop), CInt(g_objMain.lvwMacros.SelectedItems(0).Tag))
 
         Answer(Function(frmOpen) TypeOf frmOpen Is fclsMacrosEdit, _
@@ -134,7 +134,7 @@ Public Class SourceAndMacroTests
                     .btnDone.PerformClick()
                 End With
             End Sub)
-        g_objMain.GetType().GetMethod("hotMacrosX_DoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g_objMain, New Object() {objStop, EventArgs.Empty})
+        CallPrivate(g_objMain, "hotMacrosX_DoubleClick", objStop, EventArgs.Empty)
 
         Dim objReopened As New clsConfigData
         objReopened.Open(ConfigPath("SOURCES"))

@@ -59,10 +59,6 @@ Friend Module TestHelpers
         tmrAnswer.Start()
     End Sub
 
-    Public Sub Answer(ByVal strCaption As String, ByVal objAction As Action(Of Form))
-        Answer(Function(frmOpen) frmOpen.Text = strCaption, objAction)
-    End Sub
-
     ''' <summary>
     ''' Answers the next message box with this caption by its button, keeping its text.
     ''' </summary>
@@ -108,12 +104,27 @@ Friend Module TestHelpers
     End Sub
 
     ''' <summary>
-    ''' Calls a private event handler of a form, as its control would.
+    ''' Calls a private method of a form, such as an event handler, as its control would.
     ''' </summary>
-    Public Sub Raise(ByVal objTarget As Object, ByVal strHandler As String, Optional ByVal objArgs As EventArgs = Nothing)
-        objTarget.GetType().GetMethod(strHandler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance) _
-            .Invoke(objTarget, New Object() {objTarget, If(objArgs, EventArgs.Empty)})
+    Public Sub CallPrivate(ByVal objTarget As Object, ByVal strMethod As String, ByVal ParamArray objArgs() As Object)
+        objTarget.GetType().GetMethod(strMethod, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance) _
+            .Invoke(objTarget, objArgs)
     End Sub
+
+    Public Sub Raise(ByVal objTarget As Object, ByVal strHandler As String, Optional ByVal objArgs As EventArgs = Nothing)
+        CallPrivate(objTarget, strHandler, objTarget, If(objArgs, EventArgs.Empty))
+    End Sub
+
+    ''' <summary>
+    ''' A library file's editor, shown with its first code selected.
+    ''' </summary>
+    Public Function OpenEditor(ByVal objFile As clsIRCodeFile) As fclsIRLibraryEdit
+        Dim frmEdit As New fclsIRLibraryEdit
+        frmEdit.Init(objFile)
+        frmEdit.Show()
+        frmEdit.lvwEdit.Items(0).Selected = True
+        Return frmEdit
+    End Function
 
     ''' <summary>
     ''' Selects one row of a list, as a click does.

@@ -90,7 +90,7 @@ Public Class ZoneSecurityAndHelpTests
             Using objGraphics As Graphics = Graphics.FromImage(bmpPage)
                 objGraphics.Clear(Color.White)
                 Dim objPage As New Printing.PrintPageEventArgs(objGraphics, New Rectangle(50, 50, 750, 1000), New Rectangle(0, 0, 850, 1100), Nothing)
-                g_objMain.GetType().GetMethod("pd_PrintPage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g_objMain, New Object() {Nothing, objPage})
+                CallPrivate(g_objMain, "pd_PrintPage", Nothing, objPage)
                 Assert.False(objPage.HasMorePages)
             End Using
             Dim intInk As Integer = 0
