@@ -1517,6 +1517,9 @@ Public Class clsIRCodeFile
                 PackPacket(intTemp, Me.bytPacket2)
 
                 Me.intPacket2DeadTime = CInt((intVal(iPacket2Length + iPacket1Length + 5) * sngMicroSeconds * 56000) + 0.5)
+            Else
+                Me.bytPacket2 = Nothing
+                Me.intPacket2DeadTime = 0
             End If
         End Function
 

@@ -359,8 +359,7 @@ Public Class fclsIRLibraryEdit
 
     End Sub
     ''' <summary>
-    ''' Init is used instead of RefreshList, so Write is not called here. The selected index is
-    ''' clamped by Init.
+    ''' The file is written, then the list rebuilt with Init, which clamps the selected index.
     ''' </summary>
     Private Sub Delete()
 
@@ -371,6 +370,7 @@ Public Class fclsIRLibraryEdit
         structItemTag = CType(lvwEdit.SelectedItems(0).Tag, structItemTag)
 
         objIRCodeFile.DeleteCode(structItemTag.objIRCode)
+        objIRCodeFile.Write()
         Init()
     End Sub
     Private Sub CreateNew()

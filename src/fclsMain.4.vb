@@ -665,11 +665,11 @@ Partial Public Class fclsMain
         objIRCodeFile = CType(lvwIRlibrary.SelectedItems(0).Tag, clsIRCodeFile)
         objfclsIRLibraryEdit = New fclsIRLibraryEdit
         objfclsIRLibraryEdit.Init(objIRCodeFile)
-        If objfclsIRLibraryEdit.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            ' Update was successful, call Sub to resort
-            ' list view (added new library exists in lower list position)
-            LibraryInit()
-        End If
+        objfclsIRLibraryEdit.ShowDialog(Me)
+        ' The editor writes every change at once, and Properties reloads the library while it is
+        ' open, so the library is read again from the files however the editor was closed.
+        LoadLibrary()
+        LibraryInit()
     End Sub
 
     Private Sub LibraryCopy()

@@ -22,8 +22,8 @@ Public Class LibraryTests
             Sub(frmOpen)
                 With CType(frmOpen, fclsIRLibraryAdd)
                     .cboMake.Text = "ACME"
-                    .txtModel.Text = "CD100"
-                    .cboType.Text = "CD Player"
+                    .txtModel.Text = "SC100"
+                    .cboType.Text = "Screen"
                     .cboCarrier.SelectedIndex = 1
                     .btnOK.PerformClick()
                 End With
@@ -32,12 +32,11 @@ Public Class LibraryTests
 
         Dim objItem As ListViewItem = g_objMain.lvwIRlibrary.Items(0)
         Assert.Equal("ACME", objItem.Text)
-        Assert.Equal("CD Player", objItem.SubItems(2).Text)
-        Dim bytFunctions() As Byte = g_bytStandardComponentFunctions(g_bytStandardComponentType.CDPlayer)
-        Assert.Equal(bytFunctions.Length.ToString, objItem.SubItems(3).Text)
+        Assert.Equal("Screen", objItem.SubItems(2).Text)
+        Assert.Equal("3", objItem.SubItems(3).Text)
         Dim objFile As New clsIRCodeFile
-        objFile.Init("ACME", "CD100")
-        Assert.Equal(Array.ConvertAll(bytFunctions, Function(bytF) cg_strStandardFunctions(bytF)), _
+        objFile.Init("ACME", "SC100")
+        Assert.Equal(New String() {"SCREEN UP", "SCREEN DOWN", "SCREEN STOP"}, _
             Array.ConvertAll(objFile.IRCodes, Function(objCode) objCode.strFunction))
         Assert.Equal(g_bytCodeToggle.Unknown, objFile.Toggle)
         Assert.InRange(objFile.Carrier, 35800, 36200)
@@ -72,19 +71,34 @@ Public Class LibraryTests
         Assert.Equal(1, g_objMain.lvwIRlibrary.Items.Count)
     End Sub
 
+    ''' <summary>
+    ''' A code imported after Properties is in the list, and so in the next edit, once the editor
+    ''' closes.
+    ''' </summary>
     <Fact>
-    Public Sub PropertiesRenameAndRetypeTheFile()
-        Dim frmEdit As fclsIRLibraryEdit = OpenEditor(NewLibrary("ACME", "TV1", g_bytStandardComponentType.Television))
-        Answer(Function(frmOpen) TypeOf frmOpen Is fclsIRLibraryAdd, _
+    Public Sub PropertiesRenameAndRetypeTheFileAndLaterEditsAreKept()
+        NewLibrary("ACME", "TV1", g_bytStandardComponentType.Television)
+        ShowLibraryTab()
+        g_objMain.lvwIRlibrary.Items(0).Selected = True
+        Answer(Function(frmOpen) TypeOf frmOpen Is fclsIRLibraryEdit, _
             Sub(frmOpen)
-                With CType(frmOpen, fclsIRLibraryAdd)
-                    .txtModel.Text = "TV9"
-                    .cboType.Text = "Pool Pump"
-                    .cboCarrier.SelectedIndex = 3
-                    .btnOK.PerformClick()
+                With CType(frmOpen, fclsIRLibraryEdit)
+                    Answer(Function(frmAdd) TypeOf frmAdd Is fclsIRLibraryAdd, _
+                        Sub(frmAdd)
+                            With CType(frmAdd, fclsIRLibraryAdd)
+                                .txtModel.Text = "TV9"
+                                .cboType.Text = "Pool Pump"
+                                .cboCarrier.SelectedIndex = 3
+                                .btnOK.PerformClick()
+                            End With
+                        End Sub)
+                    .btnEdit.PerformClick()
+                    SelectOnly(.lvwEdit, 0)
+                    ImportHex(.btnImportHex, "0000 006D 0003 0000 0010 0020 0030 0040 0050 0060")
+                    .btnDone.PerformClick()
                 End With
             End Sub)
-        frmEdit.btnEdit.PerformClick()
+        g_objMain.btnIRLibraryEdit.PerformClick()
 
         Assert.False(IO.File.Exists(IO.Path.Combine(BaseFolder("IR Library"), "ACME.TV1.nci")))
         Dim objFile As New clsIRCodeFile
@@ -92,7 +106,20 @@ Public Class LibraryTests
         Assert.Equal(g_bytStandardComponentType.Custom, objFile.Type)
         Assert.Equal("Pool Pump", objFile.TypeString)
         Assert.InRange(objFile.Carrier, 39800, 40200)
-        frmEdit.Close()
+        Assert.Equal("Pool Pump", g_objMain.lvwIRlibrary.Items(0).SubItems(2).Text)
+        Assert.NotNull(CType(g_objMain.lvwIRlibrary.Items(0).Tag, clsIRCodeFile).IRCodes(0).bytPacket1)
+    End Sub
+
+    ''' <summary>
+    ''' Imports the hex string through the editor's Import Hex button.
+    ''' </summary>
+    Private Shared Sub ImportHex(ByVal btnImportHex As Button, ByVal strHex As String)
+        Answer(Function(frmOpen) TypeOf frmOpen Is fclsIRLibraryEditImportHex, _
+            Sub(frmOpen)
+                CType(frmOpen, fclsIRLibraryEditImportHex).txtHex.Text = strHex
+                CType(frmOpen, fclsIRLibraryEditImportHex).btnOK.PerformClick()
+            End Sub)
+        btnImportHex.PerformClick()
     End Sub
 
     <Fact>
@@ -115,6 +142,9 @@ Public Class LibraryTests
         SelectOnly(frmEdit.lvwEdit, intCount)
         frmEdit.btnDelete.PerformClick()
         Assert.Equal(intCount, objFile.CodeCount)
+        Dim objReread As New clsIRCodeFile
+        objReread.Init("ACME", "TV1")
+        Assert.Equal(intCount, objReread.CodeCount)
 
         SelectOnly(frmEdit.lvwEdit, 0)
         Dim mnuPlay As MenuItem = frmEdit.mnuKey.MenuItems.Cast(Of MenuItem)().First(Function(mnuItem) mnuItem.Text = "Play")
@@ -130,21 +160,20 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub ImportHexFillsTheFirstPacket()
+    Public Sub ImportHexWithOneSequenceReplacesBothPackets()
         Dim objFile As clsIRCodeFile = NewLibrary("ACME", "TV1", g_bytStandardComponentType.Television)
+        objFile.IRCodes(0).bytPacket2 = New Byte() {40, 20, 40, 20}
+        objFile.IRCodes(0).intPacket2DeadTime = 3000
+        objFile.Write("")
         Dim frmEdit As fclsIRLibraryEdit = OpenEditor(objFile)
-        Answer(Function(frmOpen) TypeOf frmOpen Is fclsIRLibraryEditImportHex, _
-            Sub(frmOpen)
-                CType(frmOpen, fclsIRLibraryEditImportHex).txtHex.Text = "0000 006D 0003 0000 0010 0020 0030 0040 0050 0060"
-                CType(frmOpen, fclsIRLibraryEditImportHex).btnOK.PerformClick()
-            End Sub)
-        frmEdit.btnImportHex.PerformClick()
+        ImportHex(frmEdit.btnImportHex, "0000 006D 0003 0000 0010 0020 0030 0040 0050 0060")
 
         Dim objReread As New clsIRCodeFile
         objReread.Init("ACME", "TV1")
         Assert.Equal(5, objReread.IRCodes(0).bytPacket1.Length)
         Assert.Equal(142, objReread.IRCodes(0).intPacket1DeadTime)
         Assert.Null(objReread.IRCodes(0).bytPacket2)
+        Assert.Equal(0, objReread.IRCodes(0).intPacket2DeadTime)
         frmEdit.Close()
     End Sub
 
