@@ -187,11 +187,13 @@ Public MustInherit Class clsExternalComm
     End Sub
 
     ''' <summary>
-    ''' Adds a row to the status list, coloured by its flag, and keeps it in view.
+    ''' Adds a row to the status list, coloured by its flag, and keeps it in view. The list's first
+    ''' column is zero wide, so the text goes in the second.
     ''' </summary>
     Public Sub Status(ByVal strText As String, ByVal intFlag As m_intStatusFlag)
         If IsNothing(m_objStatusControl) OrElse m_objStatusControl.IsDisposed Then Exit Sub
-        Dim objItem As ListViewItem = m_objStatusControl.Items.Add(strText)
+        Dim objItem As ListViewItem = m_objStatusControl.Items.Add("")
+        objItem.SubItems.Add(strText)
         Select Case intFlag
             Case m_intStatusFlag.Good
                 objItem.ForeColor = Color.Green

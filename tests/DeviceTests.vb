@@ -233,14 +233,21 @@ Public Class DeviceTests
         Dim frmEdit As fclsIRLibraryEdit = OpenEditor(objFile)
         ' The second press plays the other capture, so the recording does not match and fails.
         Dim strDirections As String = Nothing
+        Dim objStatus As ListViewItem = Nothing
         Answer(Function(frmOpen) TypeOf frmOpen Is fclsIRLibraryEditRecord, _
             Sub(frmOpen)
                 CType(frmOpen, fclsIRLibraryEditRecord).btnRecord.PerformClick()
                 strDirections = CType(frmOpen, fclsIRLibraryEditRecord).lblDirections.Text
+                With CType(frmOpen, fclsIRLibraryEditRecord).lvwStatus
+                    objStatus = .Items(.Items.Count - 1)
+                End With
                 Press(frmOpen, "Cancel")
             End Sub)
         frmEdit.btnRecord.PerformClick()
         Assert.StartsWith("Recording FAILED", strDirections)
+        ' The last status row gives the reason in red, in the second column: the first is zero wide.
+        Assert.StartsWith("Packet 1 Bit length mismatch", objStatus.SubItems(1).Text)
+        Assert.Equal(Color.Red, objStatus.ForeColor)
         Assert.Null(objCode.bytPacket1)
         frmEdit.Close()
     End Sub
