@@ -289,6 +289,18 @@ Public Module Globals
         g_objIRLibrary = New ArrayList(objList.Values)
     End Sub
 
+    ''' <summary>
+    ''' Opens a document or web address with the machine's own viewer or browser. Mono cannot
+    ''' shell-execute on Unix, so there the target is handed to xdg-open.
+    ''' </summary>
+    Public Sub OpenDocument(ByVal strTarget As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", """" & strTarget & """")
+        Else
+            System.Diagnostics.Process.Start(strTarget)
+        End If
+    End Sub
+
 #End Region
 
 #Region " Start "

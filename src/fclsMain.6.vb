@@ -105,10 +105,10 @@ Partial Public Class fclsMain
         strFilename = "NorlaNor Concerto Manual.pdf"
         QualifyFileName(strFilename, g_intFileType.Documentation)
 
-        ' Process.Start opens the PDF with the application associated with its file type.
+        ' OpenDocument opens the PDF with the application associated with its file type.
         Try
             'Attempt to launch the associated application
-            System.Diagnostics.Process.Start(strFilename)
+            OpenDocument(strFilename)
         Catch objError
             'Error -> Cannot find document
             MessageBox.Show("Unable to open Installation Manual", "Concerto Configurator", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -128,7 +128,7 @@ Partial Public Class fclsMain
 
         Try
             'Attempt to launch the associated application
-            System.Diagnostics.Process.Start(strFilename)
+            OpenDocument(strFilename)
         Catch objError
             'Error -> Cannot find document
             MessageBox.Show("Unable to open Serial Interface Manual", "Concerto Configurator", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -18,12 +18,12 @@ Public Class fclsUpdate
     Private Sub lnkUpdate_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkUpdate.LinkClicked
         lnkUpdate.LinkVisited = True
 
-        System.Diagnostics.Process.Start("http://www.nuvotechnologies.com/prozone.htm")
+        OpenDocument("http://www.nuvotechnologies.com/prozone.htm")
     End Sub
 
     Private Sub fclsUpdate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' LinkArea counts characters of the designer text, here 12 starting at index 117, so
-        ' editing that text shifts which words form the link.
-        lnkUpdate.LinkArea = New LinkArea(117, 12)
+        ' LinkArea counts characters of the designer text, here the 16 of "NorlaNor ProZone"
+        ' starting at index 121, so editing that text shifts which words form the link.
+        lnkUpdate.LinkArea = New LinkArea(121, 16)
     End Sub
 End Class

@@ -105,10 +105,47 @@ Public Class ZoneSecurityAndHelpTests
         g_objMain.mnuPrintSummary.PerformClick()
     End Sub
 
+    ''' <summary>
+    ''' A logging xdg-open first on the PATH stands in for the machine's viewer and browser.
+    ''' </summary>
     <Fact>
-    Public Sub TheHelpMenuOffersTheManualsThatArePresentAndTheUpdatePage()
+    Public Sub TheHelpMenuOpensTheManualsThatArePresentAndTheUpdatePage()
+        Dim strBin As String = BaseFolder("StandIn")
+        Dim strLog As String = IO.Path.Combine(strBin, "opened.txt")
+        IO.File.WriteAllText(IO.Path.Combine(strBin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & strLog & """" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x """ & IO.Path.Combine(strBin, "xdg-open") & """").WaitForExit()
+        Dim strPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", strBin & IO.Path.PathSeparator & strPath)
+        Dim strLinked As String = Nothing
+        Try
+            g_objMain.mnuHelpInstallation.PerformClick()
+            g_objMain.mnuHelpSerialInterface.PerformClick()
+            Answer(Function(frmOpen) TypeOf frmOpen Is fclsUpdate, _
+                Sub(frmOpen)
+                    With CType(frmOpen, fclsUpdate).lnkUpdate
+                        strLinked = .Text.Substring(.LinkArea.Start, .LinkArea.Length)
+                        Raise(frmOpen, "lnkUpdate_LinkClicked", New LinkLabelLinkClickedEventArgs(.Links(0)))
+                    End With
+                    frmOpen.Close()
+                End Sub)
+            g_objMain.mnuHelpUpdate.PerformClick()
+            Dim dtmEnd As DateTime = Now.AddSeconds(10)
+            Do Until (IO.File.Exists(strLog) AndAlso IO.File.ReadAllLines(strLog).Length = 3) OrElse Now > dtmEnd
+                Threading.Thread.Sleep(50)
+            Loop
+        Finally
+            Environment.SetEnvironmentVariable("PATH", strPath)
+        End Try
+        ' Each opens in its own process, so they may be logged in any order.
+        Dim strOpened() As String = IO.File.ReadAllLines(strLog)
+        Array.Sort(strOpened, StringComparer.Ordinal)
+        Assert.Equal(New String() {IO.Path.Combine(BaseFolder("Documents"), "NorlaNor Concerto Control IDD.pdf"), _
+            IO.Path.Combine(BaseFolder("Documents"), "NorlaNor Concerto Manual.pdf"), _
+            "http://www.nuvotechnologies.com/prozone.htm"}, strOpened)
+        Assert.Equal("NorlaNor ProZone", strLinked)
         Assert.True(g_objMain.mnuHelpInstallation.Enabled)
         Assert.True(g_objMain.mnuHelpSerialInterface.Enabled)
+
         Dim strManual As String = IO.Path.Combine(BaseFolder("Documents"), "NorlaNor Concerto Control IDD.pdf")
         IO.File.Move(strManual, strManual & ".away")
         Try
@@ -118,15 +155,6 @@ Public Class ZoneSecurityAndHelpTests
         Finally
             IO.File.Move(strManual & ".away", strManual)
         End Try
-
-        Dim intLinkLength As Integer = 0
-        Answer(Function(frmOpen) TypeOf frmOpen Is fclsUpdate, _
-            Sub(frmOpen)
-                intLinkLength = CType(frmOpen, fclsUpdate).lnkUpdate.LinkArea.Length
-                frmOpen.Close()
-            End Sub)
-        g_objMain.mnuHelpUpdate.PerformClick()
-        Assert.Equal(12, intLinkLength)
     End Sub
 
     <Fact>
