@@ -318,8 +318,9 @@ Public Module Globals
         fclsS.Close()
 
         If strArgs.Length > 0 AndAlso strArgs(0).EndsWith(".cfg", StringComparison.OrdinalIgnoreCase) Then
-            g_objMain.LoadFile(strArgs(0))
+            g_objMain.LoadFile(IO.Path.GetFullPath(strArgs(0)))
         End If
+        g_objMain.SetupTabs()
         Application.Run(g_objMain)
     End Sub
 

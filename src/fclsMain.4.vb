@@ -520,6 +520,7 @@ Partial Public Class fclsMain
             g_objConfigData.Save(Nothing)
             UpdateTitle()
             ZonesInit()
+            SetupTabs()
         End If
     End Sub
 
@@ -532,6 +533,7 @@ Partial Public Class fclsMain
         g_objConfigData.Save(Nothing)
         UpdateTitle()
         ZonesInit()
+        SetupTabs()
     End Sub
 
     Private Sub lvwZones_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvwZones.DoubleClick

@@ -666,11 +666,10 @@ Partial Public Class fclsMain
 
     ''' <summary>
     ''' Holds focus in the box until it contains exactly four characters, and shows the error label
-    ''' while it does not.
+    ''' while it does not. A read-only configuration's code cannot be typed, so nothing holds it.
     ''' </summary>
     Private Sub txtSecurityCode_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtSecurityCode.Validating
         If Globals.g_objConfigData.IsReadOnly Then
-            e.Cancel = True
             Exit Sub
         End If
 

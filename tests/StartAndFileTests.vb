@@ -30,6 +30,23 @@ Public Class StartAndFileTests
     End Sub
 
     <Fact>
+    Public Sub StartOpensOnTheStartTabWithNothingBehindIt()
+        Dim boolBack, boolSources As Boolean
+        Dim frmBefore As fclsMain = g_objMain
+        Answer(Function(frmOpen) frmOpen Is g_objMain AndAlso frmOpen IsNot frmBefore, _
+            Sub(frmOpen)
+                boolBack = g_objMain.btnBack.Enabled
+                boolSources = g_objMain.mnuViewSources.Enabled
+                frmOpen.Close()
+            End Sub)
+
+        Globals.Main(New String() {})
+
+        Assert.False(boolBack)
+        Assert.False(boolSources)
+    End Sub
+
+    <Fact>
     Public Sub OpenCreatesANewConfigurationAndKeepsTheNameRule()
         g_objMain.LoadFile(ConfigPath("KITCHEN"))
         Assert.True(IO.File.Exists(ConfigPath("KITCHEN")))

@@ -33,6 +33,8 @@ Public Class ZoneSecurityAndHelpTests
             End Sub)
         g_objMain.btnZonesEdit.PerformClick()
 
+        ' The first zone described opens the next steps of the wizard.
+        Assert.True(g_objMain.btnNext.Enabled)
         Dim objRow As ListViewItem = g_objMain.lvwZones.Items(2)
         Assert.Equal(New String() {"3", "KITCHEN", "-20 dB", "+2 Left", "+4 dB", "0 dB", "Auto-Dim"}, _
             objRow.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(objSub) objSub.Text).ToArray())
@@ -61,6 +63,7 @@ Public Class ZoneSecurityAndHelpTests
         SelectOnly(g_objMain.lvwZones, 2)
         g_objMain.btnZonesClear.PerformClick()
         Assert.Equal("", g_objConfigData.objZones(2).strDescription & "")
+        Assert.False(g_objMain.btnNext.Enabled)
     End Sub
 
     <Fact>
@@ -80,6 +83,20 @@ Public Class ZoneSecurityAndHelpTests
         Dim objReopened As New clsConfigData
         objReopened.Open(ConfigPath("ZONES"))
         Assert.Equal("1234", objReopened.strSecurityCode)
+    End Sub
+
+    <Fact>
+    Public Sub AReadOnlyConfigurationsKeyDoesNotHoldTheFocus()
+        g_objConfigData.objZones(0).strDescription = "HALL"
+        g_objConfigData.Save(Nothing)
+        IO.File.SetAttributes(ConfigPath("ZONES"), IO.FileAttributes.ReadOnly)
+        AnswerMessage("Read-Only Configuration", "OK")
+        g_objMain.LoadFile(ConfigPath("ZONES"))
+        g_objMain.mnuViewSecurity.PerformClick()
+        Assert.Equal(5, g_objMain.tclMain.SelectedIndex)
+        Dim objValidating As New System.ComponentModel.CancelEventArgs
+        Raise(g_objMain, "txtSecurityCode_Validating", objValidating)
+        Assert.False(objValidating.Cancel)
     End Sub
 
     <Fact>
