@@ -64,7 +64,7 @@ Public Class fclsMacrosEdit
             'This will avoid the invalid beep. The user can then fix it when they save it
             'or we will fix it for them at that point.
             e.Handled = True
-            Me.txtName.AppendText(chr)
+            Me.txtName.SelectedText = chr
         End If
 
     End Sub

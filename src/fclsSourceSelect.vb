@@ -65,7 +65,7 @@ Public Class fclsSourceSelect
             'making the change ourself instead of letting the text field do it means
             'we do not change the character if it places the field over its max length
             e.Handled = True
-            txtName.AppendText(CStr(Char.ToUpper(e.KeyChar)))
+            txtName.SelectedText = CStr(Char.ToUpper(e.KeyChar))
 
         Else
             Select Case Char.ToString(e.KeyChar)

@@ -47,9 +47,9 @@ Public Class fclsZoneEdit
         Dim chr As Char = e.KeyChar
         If Char.IsControl(chr) Then Exit Sub
         If DisplayFilter(chr) Then e.Handled = True
-        ' A lower-case letter is put in upper case while the box has room.
+        ' A lower-case letter is put in upper case where it was typed while the box has room.
         If chr <> e.KeyChar And txtDescription.Text.Length < txtDescription.MaxLength Then
-            txtDescription.AppendText(chr)
+            txtDescription.SelectedText = chr
         End If
     End Sub
 

@@ -76,16 +76,19 @@ Public Class SourceAndMacroTests
         Assert.Equal("+5.00 dB", g_objMain.lvwSources.Items(0).SubItems(5).Text)
         Assert.True(g_objMain.btnNext.Enabled)
 
-        ' An existing source keeps its make and model; Clear empties it after asking.
+        ' An existing source keeps its make and model, and a name typed in lower case replaces the
+        ' selected old one; Clear empties it after asking.
         g_objMain.lvwSources.Items(0).Selected = True
         Answer(Function(frmOpen) TypeOf frmOpen Is fclsSourceSelect, _
             Sub(frmOpen)
-                Assert.False(CType(frmOpen, fclsSourceSelect).tvwComponents.Enabled)
-                CType(frmOpen, fclsSourceSelect).txtName.Text = "CD"
-                CType(frmOpen, fclsSourceSelect).btnOK.PerformClick()
+                With CType(frmOpen, fclsSourceSelect)
+                    Assert.False(.tvwComponents.Enabled)
+                    TypeKeys(frmOpen, "txtName_KeyPress", .txtName, "main cd")
+                    .btnOK.PerformClick()
+                End With
             End Sub)
         g_objMain.btnSourcesSelect.PerformClick()
-        Assert.Equal("CD", g_objConfigData.objSources(0).strName)
+        Assert.Equal("MAIN CD", g_objConfigData.objSources(0).strName)
         Assert.Equal("PLAY", g_objConfigData.objSources(0).objMacros(g_bytDisplayPadKey.Play).strName)
 
         g_objMain.lvwSources.Items(0).Selected = True

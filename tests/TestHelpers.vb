@@ -134,6 +134,18 @@ Friend Module TestHelpers
         lvwList.Items(intIndex).Selected = True
     End Sub
 
+    ''' <summary>
+    ''' Types each character into a box as its KeyPress handler lets it: a key the handler leaves
+    ''' to the box replaces the selection, as the box itself does.
+    ''' </summary>
+    Public Sub TypeKeys(ByVal frmForm As Form, ByVal strHandler As String, ByVal txtBox As TextBox, ByVal strKeys As String)
+        For Each chrKey As Char In strKeys
+            Dim objKey As New KeyPressEventArgs(chrKey)
+            Raise(frmForm, strHandler, objKey)
+            If Not objKey.Handled Then txtBox.SelectedText = chrKey
+        Next
+    End Sub
+
     Public Function ConfigPath(ByVal strName As String) As String
         Return IO.Path.Combine(BaseFolder("Configurations"), strName & ".cfg")
     End Function

@@ -18,11 +18,7 @@ Public Class ZoneSecurityAndHelpTests
         Answer(Function(frmOpen) TypeOf frmOpen Is fclsZoneEdit, _
             Sub(frmOpen)
                 With CType(frmOpen, fclsZoneEdit)
-                    For Each chrKey As Char In "kitchen~"
-                        Dim objKey As New KeyPressEventArgs(chrKey)
-                        Raise(frmOpen, "txtDescription_KeyPress", objKey)
-                        If Not objKey.Handled Then .txtDescription.AppendText(chrKey)
-                    Next
+                    TypeKeys(frmOpen, "txtDescription_KeyPress", .txtDescription, "kitchen~")
                     .nudMaxVolume.Value = -20
                     .cboBalance.SelectedItem = "+2 Left"
                     .nudBass.Value = 4
