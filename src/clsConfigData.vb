@@ -1551,6 +1551,16 @@ Public Class clsConfigData
         End With
     End Sub
     Private Sub DecodeRawFirmware()
+        Dim iOff As Integer = m_intAddressFirmwareCopies
+        ' The mirror of EncodeRawFirmware, with copies as long as GetFirmware reads from a file.
+        m_intFirmwareMPU_Version = DecodeRawInteger(iOff)
+        ReDim m_bytFirmwareMPU_Data(c_intMPUFirmwareSize - 1)
+        Array.Copy(m_bytRaw, iOff, m_bytFirmwareMPU_Data, 0, c_intMPUFirmwareSize)
+        iOff += c_intMPUFirmwareSize
+        m_intFirmwareDPD_Version = DecodeRawInteger(iOff)
+        ReDim m_bytFirmwareDPD_Data(c_intDPDFirmwareSize - 1)
+        Array.Copy(m_bytRaw, iOff, m_bytFirmwareDPD_Data, 0, c_intDPDFirmwareSize)
+        m_intAddressEnd = iOff + c_intDPDFirmwareSize
     End Sub
 #End Region
 
@@ -1959,17 +1969,17 @@ Public Class clsConfigData
         ' Without a file name from Open or a decode there is nothing to save to.
         If IsNothing(m_strFileName) OrElse m_strFileName = "" Then Return False
         If IsSomething(strFileName) AndAlso strFileName <> "" Then
-            m_strFileName = strFileName
-            QualifyFileName(m_strFileName, g_intFileType.Config)
-            If IO.File.Exists(m_strFileName) Then
+            ' The new name is taken only once the file is to be written under it.
+            QualifyFileName(strFileName, g_intFileType.Config)
+            If IO.File.Exists(strFileName) Then
                 ' The existing file is opened in a separate instance only to show its version in
                 ' the prompt; that Open may show its own read-only message.
                 Dim objExistingConfiguration As New clsConfigData
                 Dim intResult As DialogResult
                 Dim strMessage As String
-                objExistingConfiguration.Open(m_strFileName)
+                objExistingConfiguration.Open(strFileName)
                 strMessage = "Overwrite existing configuration?" & vbCrLf & vbCrLf & _
-                             "Filename: " & IO.Path.GetFileNameWithoutExtension(m_strFileName) & vbCrLf & _
+                             "Filename: " & IO.Path.GetFileNameWithoutExtension(strFileName) & vbCrLf & _
                              "New version: " & Me.SysVerNumString & vbCrLf & _
                              "Existing version: " & objExistingConfiguration.SysVerNumString & vbCrLf
                 intResult = MessageBox.Show(strMessage, "Configuration File already exists", _
@@ -2001,6 +2011,7 @@ Public Class clsConfigData
                     Case Else
                 End Select
             End If
+            m_strFileName = strFileName
             m_strProjectName = IO.Path.GetFileNameWithoutExtension(m_strFileName)
         End If
         ' MemoryUsage reads the image just encoded, so the status bar reflects this save.

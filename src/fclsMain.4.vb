@@ -116,7 +116,7 @@ Partial Public Class fclsMain
     End Sub
 
     Private Sub mnuFileSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileSave.Click
-        If IsSomething(g_objConfigData) Then
+        If IsSomething(g_objConfigData) AndAlso Not g_objConfigData.IsReadOnly Then
             g_objConfigData.Save(Nothing)
         End If
     End Sub
@@ -145,8 +145,10 @@ Partial Public Class fclsMain
 
         QualifyFileName(strFileName, g_intFileType.Config)
 
-        g_objConfigData.Save(strFileName)
-        ' The data is reopened from the new path before the title is refreshed.
+        If Not g_objConfigData.Save(strFileName) Then Exit Sub
+        ' The data is reopened from the new path before the title is refreshed. After a No to
+        ' overwriting, Save asks again through the same dialog, which then holds the name written.
+        strFileName = dlgSaveFileConfig.FileName
         g_objConfigData.Open(strFileName)
         UpdateTitle()
     End Sub
@@ -158,7 +160,7 @@ Partial Public Class fclsMain
             mnuFileSave.Enabled = False
         Else
             mnuFileSaveAs.Enabled = True
-            mnuFileSave.Enabled = True
+            mnuFileSave.Enabled = Not g_objConfigData.IsReadOnly
         End If
     End Sub
 

@@ -85,6 +85,12 @@ Public Class StartAndFileTests
         Assert.True(g_objConfigData.IsReadOnly)
         Assert.EndsWith("(Read-Only)", g_objMain.Text)
         Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(frmOpen) TypeOf frmOpen Is fclsWarnOpen)
+
+        ' File > Save leaves it as it is.
+        Dim bytBefore() As Byte = IO.File.ReadAllBytes(ConfigPath("LOCKED"))
+        g_objConfigData.strSecurityCode = "9876"
+        g_objMain.mnuFileSave.PerformClick()
+        Assert.Equal(bytBefore, IO.File.ReadAllBytes(ConfigPath("LOCKED")))
     End Sub
 
     <Fact>
@@ -106,6 +112,44 @@ Public Class StartAndFileTests
         Dim objReopened As New clsConfigData
         Assert.True(objReopened.Open(ConfigPath("OLD")))
         Assert.Equal("1234", objReopened.strSecurityCode)
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next Save As dialogs with these names in turn, accepting the dialog's own
+    ''' question when the file exists.
+    ''' </summary>
+    Private Shared Sub AnswerSaveDialog(ByVal ParamArray strNames() As String)
+        Answer(Function(frmOpen) frmOpen.Text = "Save Concerto Configuration File", _
+            Sub(frmOpen)
+                AllControls(frmOpen).Where(Function(ctl) ctl.GetType() Is GetType(ComboBox)).ElementAt(1).Text = ConfigPath(strNames(0))
+                If IO.File.Exists(ConfigPath(strNames(0))) Then AnswerMessage("Save", "OK")
+                Press(frmOpen, "Save")
+                If strNames.Length > 1 Then AnswerSaveDialog(strNames.Skip(1).ToArray())
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsOverAnExistingFileGoesOnOnlyWithTheFileWritten()
+        g_objMain.LoadFile(ConfigPath("KITCHEN"))
+        g_objMain.LoadFile(ConfigPath("DEN"))
+        g_objConfigData.strSecurityCode = "1234"
+
+        ' Cancel leaves the configuration, its file and its title as they were.
+        AnswerSaveDialog("KITCHEN")
+        AnswerMessage("Configuration File already exists", "Cancel")
+        g_objMain.mnuFileSaveAs.PerformClick()
+        Assert.StartsWith("Concerto Configurator -- DEN", g_objMain.Text)
+        g_objConfigData.Save(Nothing)
+        Dim objKitchen As New clsConfigData
+        objKitchen.Open(ConfigPath("KITCHEN"))
+        Assert.Equal("5555", objKitchen.strSecurityCode)
+
+        ' No, then a new name, goes on with the file written under that name.
+        AnswerSaveDialog("KITCHEN", "GARAGE")
+        AnswerMessage("Configuration File already exists", "No")
+        g_objMain.mnuFileSaveAs.PerformClick()
+        Assert.StartsWith("Concerto Configurator -- GARAGE", g_objMain.Text)
+        Assert.Equal("1234", g_objConfigData.strSecurityCode)
     End Sub
 
     <Fact>

@@ -171,9 +171,9 @@ Public Class ZoneSecurityAndHelpTests
     End Sub
 
     <Fact>
-    Public Sub TheNewestFirmwareImagesAndTheirCRCsLandInTheSavedImage()
-        Dim bytMPU(999) As Byte
-        Dim bytDPD(499) As Byte
+    Public Sub TheNewestFirmwareImagesAndTheirCRCsLandInTheSavedImageAndStayWithIt()
+        Dim bytMPU(clsConfigData.c_intMPUFirmwareSize - 1) As Byte
+        Dim bytDPD(clsConfigData.c_intDPDFirmwareSize - 1) As Byte
         For intI As Integer = 0 To bytMPU.Length - 1
             bytMPU(intI) = CByte((intI * 7 + 3) And &HFF)
         Next
@@ -193,9 +193,19 @@ Public Class ZoneSecurityAndHelpTests
         objExpected.AddRange(bytMPU)
         objExpected.AddRange(New Byte() {2, 1})
         objExpected.AddRange(bytDPD)
-        Dim bytImage() As Byte = IO.File.ReadAllBytes(ConfigPath("ZONES"))
-        Dim strImage As String = BitConverter.ToString(bytImage)
-        Assert.Contains(BitConverter.ToString(objExpected.ToArray()), strImage)
+        Dim strExpected As String = BitConverter.ToString(objExpected.ToArray())
+        Assert.Contains(strExpected, BitConverter.ToString(IO.File.ReadAllBytes(ConfigPath("ZONES"))))
+
+        ' Opened where no images are at hand, it shows the figure of the save and keeps its copies.
+        Dim strMemory As String = g_objMain.sbpMemory.Text
+        For Each strFile As String In IO.Directory.GetFiles(BaseFolder("Firmware"))
+            IO.File.Delete(strFile)
+        Next
+        g_keyUser.SetValue("WarnOpen", 0)
+        g_objMain.LoadFile(ConfigPath("ZONES"))
+        Assert.Equal(strMemory, g_objMain.sbpMemory.Text)
+        Assert.True(g_objConfigData.Save(Nothing))
+        Assert.Contains(strExpected, BitConverter.ToString(IO.File.ReadAllBytes(ConfigPath("ZONES"))))
     End Sub
 
 End Class
