@@ -224,6 +224,7 @@ Public Class clsIRCodeFile
 
         If m_objIRCodes.GetLength(0) = 1 Then
             m_objIRCodes = Nothing
+            m_boolModified = True
         Else
             ReDim objTempArray(0 To m_objIRCodes.GetLength(0) - 2)
             iDestIndex = 0
@@ -273,9 +274,9 @@ Public Class clsIRCodeFile
     End Function
 
     ''' <summary>
-    ''' iLen = 0 writes a NUL-terminated string of any length. For a fixed field, the text must be
-    ''' shorter than iLen so that at least one NUL lands in the field, because ReadString cuts at
-    ''' the first NUL. Each character is stored as one byte.
+    ''' iLen = 0 writes a NUL-terminated string of any length. For a fixed field, longer text is cut
+    ''' to iLen - 1 characters so that at least one NUL lands in the field, because ReadString cuts
+    ''' at the first NUL. Each character is stored as one byte.
     ''' </summary>
     Private Sub WriteString(ByVal s As String, ByVal iLen As Integer)
         Dim i As Integer
@@ -283,6 +284,8 @@ Public Class clsIRCodeFile
         If iLen = 0 Then
             'Append terminating <nul> if variable length string
             s = s + Chr(0)
+        ElseIf s.Length >= iLen Then
+            s = s.Substring(0, iLen - 1)
         End If
 
         'Pad to minimum length
@@ -814,20 +817,23 @@ Public Class clsIRCodeFile
         m_bytFileFormatMajor = cm_bytCurrentFileFormatMajor
         m_bytFileFormatMinor = cm_bytCurrentFileFormatMinor
 
-        WriteSignature()
-        WriteFileName()
-        WriteComponent()
-        WriteCodeCount()
-        WriteCodes()
-
-        If IsSomething(m_objBinaryWriter) Then
-            m_objBinaryWriter.Close()
-            m_objBinaryWriter = Nothing
-        End If
-        If IsSomething(m_objFileStream) Then
-            m_objFileStream.Close()
-            m_objFileStream = Nothing
-        End If
+        Try
+            WriteSignature()
+            WriteFileName()
+            WriteComponent()
+            WriteCodeCount()
+            WriteCodes()
+        Finally
+            ' The file is closed even when a field cannot be written.
+            If IsSomething(m_objBinaryWriter) Then
+                m_objBinaryWriter.Close()
+                m_objBinaryWriter = Nothing
+            End If
+            If IsSomething(m_objFileStream) Then
+                m_objFileStream.Close()
+                m_objFileStream = Nothing
+            End If
+        End Try
 
         If boolReturnValue Then
             ' file was opened and saved successfully so clear modified code flags
@@ -864,31 +870,34 @@ Public Class clsIRCodeFile
         m_objFileStream = New FileStream(strFileName, FileMode.Open, FileAccess.Read)
         m_objBinaryReader = New BinaryReader(m_objFileStream)
 
-        'filename
-        m_strFileName = Path.GetFileNameWithoutExtension(strFileName)
-        ReadSignature()
+        Try
+            'filename
+            m_strFileName = Path.GetFileNameWithoutExtension(strFileName)
+            ReadSignature()
 
-        ' The first three bytes must match the signature. The fourth byte must be 1 in a format
-        ' 0.1 file and the code signature in any later format. A mismatch only makes the result
-        ' False; the rest of the file is still read.
-        If Not ((m_bytSignature(0) = cm_bytSignature0) And (m_bytSignature(1) = cm_bytSignature1) And (m_bytSignature(2) = cm_bytSignature2)) _
-            Or ((m_bytFileFormatMajor = 0 And m_bytFileFormatMinor = 1) And Not (m_bytSignature(3) = &H1)) _
-            Or (Not (m_bytFileFormatMajor = 0 And m_bytFileFormatMinor = 1) And Not (m_bytSignature(3) = cm_bytSignatureCode)) Then
-            boolReturnValue = False
-        End If
+            ' The first three bytes must match the signature. The fourth byte must be 1 in a format
+            ' 0.1 file and the code signature in any later format. A mismatch only makes the result
+            ' False; the rest of the file is still read.
+            If Not ((m_bytSignature(0) = cm_bytSignature0) And (m_bytSignature(1) = cm_bytSignature1) And (m_bytSignature(2) = cm_bytSignature2)) _
+                Or ((m_bytFileFormatMajor = 0 And m_bytFileFormatMinor = 1) And Not (m_bytSignature(3) = &H1)) _
+                Or (Not (m_bytFileFormatMajor = 0 And m_bytFileFormatMinor = 1) And Not (m_bytSignature(3) = cm_bytSignatureCode)) Then
+                boolReturnValue = False
+            End If
 
-        ReadComponent()
-        ReadCodeCount()
-        ReadCodes()
-
-        If IsSomething(m_objBinaryReader) Then
-            m_objBinaryReader.Close()
-            m_objBinaryReader = Nothing
-        End If
-        If IsSomething(m_objFileStream) Then
-            m_objFileStream.Close()
-            m_objFileStream = Nothing
-        End If
+            ReadComponent()
+            ReadCodeCount()
+            ReadCodes()
+        Finally
+            ' The file is closed even when it ends too soon or holds a malformed field.
+            If IsSomething(m_objBinaryReader) Then
+                m_objBinaryReader.Close()
+                m_objBinaryReader = Nothing
+            End If
+            If IsSomething(m_objFileStream) Then
+                m_objFileStream.Close()
+                m_objFileStream = Nothing
+            End If
+        End Try
 
         If boolReturnValue Then
             ' file was opened and saved successfully so clear modified code flags
@@ -917,7 +926,7 @@ Public Class clsIRCodeFile
 
     ''' <summary>
     ''' If no library file exists and a type is given, the standard function names for that type are
-    ''' added as empty codes and the file is marked modified.
+    ''' added as empty codes and the file is marked modified. Returns whether the file was read.
     ''' </summary>
     Public Function Init(ByVal strMake As String, ByVal strModel As String, Optional ByVal bytType As g_bytStandardComponentType = g_bytStandardComponentType.Undefined) As Boolean
         Dim boolSuccess As Boolean
@@ -936,10 +945,11 @@ Public Class clsIRCodeFile
 
             m_boolModified = True
         End If
+        Return boolSuccess
     End Function
 
     Public Function Init(ByVal strFileName As String) As Boolean
-        Me.Read(strFileName)
+        Return Me.Read(strFileName)
     End Function
 
     Public ReadOnly Property Make() As String
@@ -956,7 +966,8 @@ Public Class clsIRCodeFile
 
     ''' <summary>
     ''' The new file is written before the old one is deleted, so a failed write leaves the old
-    ''' library in place. Clearing m_strFileName makes FileName derive "Make.Model".
+    ''' library in place. A change of letter case alone may name the same file, so there the old
+    ''' file is deleted first. Clearing m_strFileName makes FileName derive "Make.Model".
     ''' </summary>
     Public Function Rename(ByVal strMake As String, ByVal strModel As String) As Boolean
         Dim boolSuccess As Boolean
@@ -971,6 +982,11 @@ Public Class clsIRCodeFile
             m_strMake = strMake
             m_strModel = strModel
             m_strFileName = ""
+            If String.Compare(strOldFileName, FileName, True) = 0 Then
+                QualifyFileName(strOldFileName, g_intFileType.Library)
+                File.Delete(strOldFileName)
+                Return Me.Write()
+            End If
             boolSuccess = Me.Write()
             If Not boolSuccess Then
                 Return False
@@ -1262,7 +1278,7 @@ Public Class clsIRCodeFile
                     For Each p In bytPacket
                         dC += (p * c)
                     Next
-                    dC += Me.intPacket2DeadTime * (c - 1)  'No dead time after very last packet 2
+                    dC += Me.intPacket2DeadTime * Math.Max(c - 1, 0)  'No dead time after very last packet 2
                 End If
 
                 Return CSng(dC / 57600)
@@ -1294,7 +1310,7 @@ Public Class clsIRCodeFile
                     For Each p In bytPacket
                         dC += (p * c)
                     Next
-                    dC += Me.intTogglePacket2DeadTime * (c - 1)  'No dead time after very last packet 2
+                    dC += Me.intTogglePacket2DeadTime * Math.Max(c - 1, 0)  'No dead time after very last packet 2
                 End If
 
                 Return CSng(dC / 57600)
@@ -1312,9 +1328,9 @@ Public Class clsIRCodeFile
         End Sub
 
         ''' <summary>
-        ''' Values up to 254 take one byte. Larger values take three bytes: 0, low, high. Because of
-        ''' this, a single value of 255 is never written as one byte. Values above 65535 lose their
-        ''' high bits, and a value of 0 is written as a single 0 byte.
+        ''' Values 1 to 254 take one byte. Larger values, and 0, take three bytes: 0, low, high.
+        ''' Because of this, a single value of 255 is never written as one byte, and a lone 0 byte is
+        ''' always an escape. Values above 65535 lose their high bits.
         ''' </summary>
         Public Shared Sub PackPacket(ByVal intIn() As Integer, ByRef bytOut() As Byte)
             Dim bytSize As Integer
@@ -1329,7 +1345,7 @@ Public Class clsIRCodeFile
             End If
 
             For i = 0 To intIn.GetUpperBound(0)
-                If intIn(i) > 254 Then
+                If intIn(i) > 254 Or intIn(i) = 0 Then
                     bytSize += 3
                 Else
                     bytSize += 1
@@ -1340,7 +1356,7 @@ Public Class clsIRCodeFile
             bytIndex = 0
 
             For i = 0 To intIn.GetUpperBound(0)
-                If intIn(i) > 254 Then
+                If intIn(i) > 254 Or intIn(i) = 0 Then
                     bytOut(bytIndex) = &H0
                     bytOut(bytIndex + 1) = CByte(intIn(i) And &HFF)
                     bytOut(bytIndex + 2) = CByte((intIn(i) >> 8) And &HFF)
@@ -1495,12 +1511,12 @@ Public Class clsIRCodeFile
             If iPacket1Length > 0 Then
                 ReDim intTemp(0 To iPacket1Length - 1)
                 For i = 0 To iPacket1Length - 1
-                    intTemp(i) = CInt((intVal(i + 4) * sngMicroSeconds * 56000) + 0.5)
+                    intTemp(i) = CInt((intVal(i + 4) * sngMicroSeconds * 57600) + 0.5)
                 Next
 
                 PackPacket(intTemp, Me.bytPacket1)
 
-                Me.intPacket1DeadTime = CInt((intVal(iPacket1Length + 4) * sngMicroSeconds * 56000) + 0.5)
+                Me.intPacket1DeadTime = CInt((intVal(iPacket1Length + 4) * sngMicroSeconds * 57600) + 0.5)
             Else
                 Me.bytPacket1 = Nothing
                 Me.intPacket1DeadTime = 0
@@ -1511,16 +1527,17 @@ Public Class clsIRCodeFile
             If iPacket2Length > 0 Then
                 ReDim intTemp(0 To iPacket2Length - 1)
                 For i = 0 To iPacket2Length - 1
-                    intTemp(i) = CInt(intVal(i + iPacket1Length + 5) * sngMicroSeconds * 56000 + 0.5)
+                    intTemp(i) = CInt(intVal(i + iPacket1Length + 5) * sngMicroSeconds * 57600 + 0.5)
                 Next
 
                 PackPacket(intTemp, Me.bytPacket2)
 
-                Me.intPacket2DeadTime = CInt((intVal(iPacket2Length + iPacket1Length + 5) * sngMicroSeconds * 56000) + 0.5)
+                Me.intPacket2DeadTime = CInt((intVal(iPacket2Length + iPacket1Length + 5) * sngMicroSeconds * 57600) + 0.5)
             Else
                 Me.bytPacket2 = Nothing
                 Me.intPacket2DeadTime = 0
             End If
+            Return True
         End Function
 
         ''' <summary>

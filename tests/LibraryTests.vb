@@ -171,10 +171,32 @@ Public Class LibraryTests
         Dim objReread As New clsIRCodeFile
         objReread.Init("ACME", "TV1")
         Assert.Equal(5, objReread.IRCodes(0).bytPacket1.Length)
-        Assert.Equal(142, objReread.IRCodes(0).intPacket1DeadTime)
+        ' 96 cycles of 109 / 4145146 s are 2.52 ms, 146 units of 1/57600 s.
+        Assert.Equal(146, objReread.IRCodes(0).intPacket1DeadTime)
         Assert.Null(objReread.IRCodes(0).bytPacket2)
         Assert.Equal(0, objReread.IRCodes(0).intPacket2DeadTime)
+        Assert.True(objReread.IRCodes(1).ImportHex("0000 006D 0001 0000 0010 0060"))
         frmEdit.Close()
+    End Sub
+
+    ''' <summary>
+    ''' A make of more than 31 characters is cut to its field, and deleting the last code is a
+    ''' change to save.
+    ''' </summary>
+    <Fact>
+    Public Sub ALongMakeAndALastDeletionAreKeptInTheFile()
+        Dim strMake As String = New String("A"c, 40)
+        NewLibrary(strMake, "SC1", g_bytStandardComponentType.Screen)
+        Dim objReread As New clsIRCodeFile
+        objReread.Init(strMake, "SC1")
+        Assert.Equal(strMake.Substring(0, 31), objReread.Make)
+        Assert.Equal("SC1", objReread.Model)
+
+        objReread.DeleteCode(objReread.IRCodes(1))
+        objReread.DeleteCode(objReread.IRCodes(1))
+        objReread.Write("")
+        objReread.DeleteCode(objReread.IRCodes(0))
+        Assert.True(objReread.Modified)
     End Sub
 
     <Fact>
