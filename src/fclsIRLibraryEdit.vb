@@ -542,6 +542,8 @@ Public Class fclsIRLibraryEdit
         btnCreateNew.Enabled = Not objIRCodeFile.WriteProtected
         mnuDelete.Enabled = Not objIRCodeFile.WriteProtected
         mnuRecord.Enabled = Not objIRCodeFile.WriteProtected
+        ' The list menu then follows the selection, like the buttons; no row is selected yet.
+        lvwEdit_SelectedIndexChanged(lvwEdit, EventArgs.Empty)
 
         mnuKey.MenuItems.Add("[None]", AddressOf mnuKeyX_Click).Enabled = Not objIRCodeFile.WriteProtected
         For intI = 0 To 34

@@ -126,7 +126,11 @@ Public Class LibraryTests
     Public Sub CodesAreCreatedDeletedAndGivenFreeKeys()
         Dim objFile As clsIRCodeFile = NewLibrary("ACME", "TV1", g_bytStandardComponentType.Television)
         Dim intCount As Integer = objFile.CodeCount
-        Dim frmEdit As fclsIRLibraryEdit = OpenEditor(objFile)
+        Dim frmEdit As New fclsIRLibraryEdit
+        frmEdit.Init(objFile)
+        frmEdit.Show()
+        ' Before a row is picked, the list menu offers nothing that needs one.
+        Assert.DoesNotContain(frmEdit.mnuList.MenuItems.Cast(Of MenuItem)(), Function(mnuItem) mnuItem.Enabled)
 
         ' A new code goes straight to recording; with no Learning Station it is cancelled.
         Answer(Function(frmOpen) TypeOf frmOpen Is fclsIRLibraryEditCreate, _
