@@ -578,15 +578,15 @@ Public Class clsConcerto
     End Function
 
     ''' <summary>
-    ''' Returns the unit to 9600 and sends "CM*" before releasing the port. If SioBaud or the send
-    ''' fails, the method exits without calling SioDone and m_boolOpen stays True.
+    ''' Returns the unit to 9600 and sends "CM*" before releasing the port. The port is released
+    ''' even when SioBaud or the send fails.
     ''' </summary>
     Public Overrides Sub Close()
         If Opened Then
             m_intError = wsc32.SioBaud(m_intPort, wsc32.SioBaudRate.Baud9600)
             If m_intError < 0 Then
                 DoError(".Close SioBaud", m_intError, m_intStatusFlag.Bad)
-                Exit Sub
+                GoTo Release
             End If
             m_intError = wsc32.SioDTR(m_intPort, wsc32.SioLineCommandCode.SetLine)
             If m_intError < 0 Then
@@ -597,8 +597,10 @@ Public Class clsConcerto
             m_intError = Send("CM*")
             If m_intError < 0 Then
                 DoError(".Close Send(CM*)", m_intError, m_intStatusFlag.Bad)
-                Exit Sub
+                GoTo Release
             End If
+' The port is released even when the unit cannot be reset.
+Release:
             wsc32.SioDone(m_intPort)
             m_boolOpen = False
         End If

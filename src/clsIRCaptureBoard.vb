@@ -170,14 +170,14 @@ Public Class clsIRCaptureBoard
 
     ''' <summary>
     ''' Sends CM* first at 38400 and then at 9600, so it reaches the unit at whichever rate the last
-    ''' operation left. A failed SioBaud or Send exits without SioDone and leaves m_boolOpen True.
+    ''' operation left. The port is released even when SioBaud or the send fails.
     ''' </summary>
     Public Overrides Sub Close()
         If Opened() Then
             m_intError = wsc32.SioBaud(m_intPort, wsc32.SioBaudRate.Baud38400)
             If m_intError < 0 Then
                 DoError(".Close SioBaud", m_intError, m_intStatusFlag.Bad)
-                Exit Sub
+                GoTo Release
             End If
             m_intError = wsc32.SioDTR(m_intPort, wsc32.SioLineCommandCode.ClearLine)
             If m_intError < 0 Then
@@ -187,13 +187,13 @@ Public Class clsIRCaptureBoard
             m_intError = Send("CM*")
             If m_intError < 0 Then
                 DoError(".Close Send(CM*)", m_intError, m_intStatusFlag.Bad)
-                Exit Sub
+                GoTo Release
             End If
             Delay(100)
             m_intError = wsc32.SioBaud(m_intPort, wsc32.SioBaudRate.Baud9600)
             If m_intError < 0 Then
                 DoError(".Close SioBaud", m_intError, m_intStatusFlag.Bad)
-                Exit Sub
+                GoTo Release
             End If
             m_intError = wsc32.SioDTR(m_intPort, wsc32.SioLineCommandCode.ClearLine)
             If m_intError < 0 Then
@@ -203,8 +203,10 @@ Public Class clsIRCaptureBoard
             m_intError = Send("CM*")
             If m_intError < 0 Then
                 DoError(".Close Send(CM*)", m_intError, m_intStatusFlag.Bad)
-                Exit Sub
+                GoTo Release
             End If
+' The port is released even when the unit cannot be reset.
+Release:
             wsc32.SioDone(m_intPort)
             m_boolOpen = False
         End If
@@ -638,7 +640,6 @@ Public Class clsIRCaptureBoard
         End If
 
         Delay(50)
-        dtmStop = Now.AddSeconds(IRCode.Duration * 1.1 + 0.1)
 
         m_intError = Send(bytCarrierDivisor)
         If m_intError < 0 Then
@@ -729,14 +730,22 @@ Public Class clsIRCaptureBoard
             Return False
         End If
 
-        ' A timeout of 0 polls, and only '$' or m_boolAbort ends this wait.
+        ' A timeout of 0 polls, and '$', m_boolAbort or the time limit ends this wait. The unit
+        ' sends the code once it has all of it, so the limit is the code's duration and a margin
+        ' from the last byte sent.
+        dtmStop = Now.AddSeconds(IRCode.Duration * 1.1 + 0.1)
         Do
             m_intError = Receive(RxArray, 1, 0)
             Delay(0)
-        Loop Until ((m_intError = 1) AndAlso (RxArray(0) = Asc("$"c))) Or m_boolAbort
+        Loop Until ((m_intError = 1) AndAlso (RxArray(0) = Asc("$"c))) Or m_boolAbort Or Now > dtmStop
         If m_boolAbort Then
             Status(className & ".TestCode Aborted", m_intStatusFlag.Warning)
             Close()
+            Return False
+        End If
+        If m_intError <> 1 OrElse RxArray(0) <> Asc("$"c) Then
+            Status("Timeout--Learning Station did not finish the code", m_intStatusFlag.Bad)
+            m_intError = Send("CM*")
             Return False
         End If
         Return True

@@ -479,6 +479,7 @@ Bye:
         Else
 
             ' Done with temporary items
+            m_objBoard.Close()
             m_objBoard = Nothing
             Me.m_objModified = Nothing
 

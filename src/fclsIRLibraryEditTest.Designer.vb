@@ -69,6 +69,7 @@ Partial Public Class fclsIRLibraryEditTest
         '
         'btnTest
         '
+        Me.btnTest.Enabled = False
         Me.btnTest.Location = New System.Drawing.Point(108, 164)
         Me.btnTest.Name = "btnTest"
         Me.btnTest.Size = New System.Drawing.Size(75, 40)

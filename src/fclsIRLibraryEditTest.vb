@@ -145,6 +145,7 @@ Partial Public Class fclsIRLibraryEditTest
             m_objBoard.Abort()
         Else
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
+            m_objBoard.Close()
             m_objBoard = Nothing
             Me.Close()
         End If

@@ -72,6 +72,7 @@ Partial Class fclsMacrosEditTest
         '
         'btnTest
         '
+        Me.btnTest.Enabled = False
         Me.btnTest.Location = New System.Drawing.Point(108, 148)
         Me.btnTest.Name = "btnTest"
         Me.btnTest.Size = New System.Drawing.Size(75, 40)

@@ -174,6 +174,7 @@ Partial Public Class fclsMacrosEditTest
 			m_objBoard.Abort()
 		Else
 			' Closes without saving the tested status or the blaster choice.
+			m_objBoard.Close()
 			m_objBoard = Nothing
 			Me.Close()
             DialogResult = System.Windows.Forms.DialogResult.Cancel

@@ -278,6 +278,33 @@ Public Class DeviceTests
         frmEdit.Close()
     End Sub
 
+    ''' <summary>
+    ''' Cancel before anything is sent lets the Learning Station go in each dialog that opened it.
+    ''' </summary>
+    <Fact>
+    Public Sub CancelBeforeAnyPressReleasesTheLearningStation()
+        StartDevice("COM2", "learning", Captures(cm_intPacket))
+        Dim objFile As clsIRCodeFile = NewLibrary("ACME", "TV4", g_bytStandardComponentType.Television)
+        objFile.IRCodes(0).bytPacket1 = Bytes(cm_intPacket)
+        objFile.IRCodes(0).intPacket1DeadTime = 3000
+        objFile.Write("")
+        Dim frmEdit As fclsIRLibraryEdit = OpenEditor(objFile)
+        For Each btnOpen As Button In {frmEdit.btnRecord, frmEdit.btnTest}
+            Answer(Function(frmOpen) TypeOf frmOpen Is fclsIRLibraryEditRecord OrElse TypeOf frmOpen Is fclsIRLibraryEditTest, _
+                Sub(frmOpen) Press(frmOpen, "Cancel"))
+            btnOpen.PerformClick()
+            Assert.Equal(CInt(wsc32.SioReturnCode.NotOpen), wsc32.SioDone(wsc32.SioPort.COM2))
+        Next
+        frmEdit.Close()
+
+        MakeConfiguration("CANCEL")
+        Dim frmTest As New fclsMacrosEditTest
+        frmTest.objMacro = g_objConfigData.objSources(1).objMacros(g_bytDisplayPadKey.Stop)
+        Answer(Function(frmOpen) frmOpen Is frmTest, Sub(frmOpen) Press(frmOpen, "Cancel"))
+        frmTest.ShowDialog()
+        Assert.Equal(CInt(wsc32.SioReturnCode.NotOpen), wsc32.SioDone(wsc32.SioPort.COM2))
+    End Sub
+
     <Fact>
     Public Sub TestingAMacroMarksItTested()
         StartDevice("COM2", "learning", Captures(cm_intPacket))
