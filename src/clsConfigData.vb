@@ -1943,9 +1943,10 @@ Public Class clsConfigData
             ReadRaw(m_strFileName)
             'MUST Decode BEFORE enforcing any R/O
             If Not DecodeRaw() Then Return False
-            ' The project name decoded from the image is replaced by the file name, so a renamed
-            ' file shows its new name.
+            ' The project name and file decoded from the image are replaced by the file opened, so
+            ' a renamed file shows its new name and is saved where it was opened.
             m_strProjectName = IO.Path.GetFileNameWithoutExtension(strFileName)
+            m_strFileName = strFileName
             If IO.File.GetAttributes(strFileName) And IO.FileAttributes.ReadOnly Then
                 m_boolReadOnly = True
                 MessageBox.Show("This configuration file is Read-Only." & _

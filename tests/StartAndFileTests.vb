@@ -114,6 +114,21 @@ Public Class StartAndFileTests
         Assert.Equal("1234", objReopened.strSecurityCode)
     End Sub
 
+    <Fact>
+    Public Sub ARenamedFileIsSavedWhereItWasOpened()
+        g_objMain.LoadFile(ConfigPath("FIRST"))
+        IO.File.Move(ConfigPath("FIRST"), ConfigPath("SECOND"))
+        Answer(Function(frmOpen) TypeOf frmOpen Is fclsWarnOpen, Sub(frmOpen) Press(frmOpen, "OK"))
+        g_objMain.LoadFile(ConfigPath("SECOND"))
+        g_objConfigData.strSecurityCode = "1357"
+        g_objMain.mnuFileSave.PerformClick()
+
+        Assert.False(IO.File.Exists(ConfigPath("FIRST")))
+        Dim objReopened As New clsConfigData
+        objReopened.Open(ConfigPath("SECOND"))
+        Assert.Equal("1357", objReopened.strSecurityCode)
+    End Sub
+
     ''' <summary>
     ''' Answers the next Save As dialogs with these names in turn, accepting the dialog's own
     ''' question when the file exists.
