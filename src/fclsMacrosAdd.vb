@@ -8,6 +8,7 @@ Public Class fclsMacrosAdd
         Dim fclsMacrosEdit As New fclsMacrosEdit
         ' This dialog returns OK whatever the editor's result.
         fclsMacrosEdit.ShowDialog(Me)
+        fclsMacrosEdit.Dispose()
         Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
@@ -22,11 +23,11 @@ Public Class fclsMacrosAdd
         ' edited.
         If Char.IsControl(e.KeyChar) Then Exit Sub
 
-        ' A lower-case letter is upper-cased and appended to the end of the text, not at the
-        ' caret. At MaxLength it is not appended and instead falls through to the checks below.
+        ' A lower-case letter is upper-cased and typed at the caret, replacing the selection. At
+        ' MaxLength it is not typed and instead falls through to the checks below.
         If (Char.IsLower(e.KeyChar) And (txtName.Text.Length < txtName.MaxLength)) Then
             e.Handled = True
-            txtName.AppendText(Char.ToUpper(e.KeyChar))
+            txtName.SelectedText = Char.ToUpper(e.KeyChar)
         End If
 
         Dim strKeyPress As String
@@ -65,6 +66,6 @@ Public Class fclsMacrosAdd
     End Sub
 
     Private Sub fclsMacrosAdd_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.btnOK.Enabled = Not g_objConfigData.IsReadOnly
+        Me.btnOK.Enabled = ((Me.txtName.Text <> "") And (Not g_objConfigData.IsReadOnly))
     End Sub
 End Class

@@ -155,6 +155,7 @@ Public Class fclsMacrosEdit
                             Loop While sizeCode.Width < sizeFunc.Width
                             nCode.Text = nCode.Text.Substring(0, nCode.Text.Length - 1)
                             nCode.Text &= "  " 'Add two more spaces in case they expand the font so the node wid will be enuf to show the full node text
+                            g.Dispose()
                         End If
                     Next
                 End If
@@ -203,6 +204,7 @@ Public Class fclsMacrosEdit
                             Loop While sizeCode.Width < sizeFunc.Width
                             nCode.Text = nCode.Text.Substring(0, nCode.Text.Length - 1)
                             nCode.Text &= "  " 'Add two more spaces in case they expand the font so the node wid will be enuf to show the full node text
+                            g.Dispose()
                         End If
                     Next
                 End If

@@ -231,6 +231,7 @@ Partial Public Class fclsMain
                                                     End If
                                                     objCode.bytType = objIRC.Type
                                                     objCode.bytCodeType = objIRC.CodeType
+                                                    objCode.strNorlaNorNetString = objIRF.strNorlaNorNet
                                                     objCode.intPacket1DeadTime = objIRF.intPacket1DeadTime
                                                     objCode.intPacket2DeadTime = objIRF.intPacket2DeadTime
                                                     objCode.intTogglePacket1DeadTime = objIRF.intTogglePacket1DeadTime

@@ -161,4 +161,55 @@ Public Class SourceAndMacroTests
         Assert.False(g_objConfigData.objSources(0).objMacros(g_bytDisplayPadKey.Stop).boolDefined)
     End Sub
 
+    ''' <summary>
+    ''' A network code keeps its command string when Update rebuilds it from the library.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdateKeepsTheStringOfANetworkCode()
+        NewLibrary("ACME", "NET1", g_bytStandardComponentType.Lighting)
+        ' The file is made a network library (code type at 355) whose first code (at 512) holds a
+        ' string after its 35 header bytes; the last code's string needs the file longer.
+        Dim strFile As String = IO.Path.Combine(BaseFolder("IR Library"), "ACME.NET1.nci")
+        Dim bytFile() As Byte = IO.File.ReadAllBytes(strFile)
+        Array.Resize(bytFile, bytFile.Length + 256)
+        bytFile(355) = g_bytCodeType.NorlaNorNet
+        Text.Encoding.ASCII.GetBytes("LIGHTS ON" & ChrW(0)).CopyTo(bytFile, 512 + 35)
+        IO.File.WriteAllBytes(strFile, bytFile)
+        LoadLibrary()
+        Dim objCode As New clsConfigData.clsCode
+        objCode.strMake = "ACME"
+        objCode.strModel = "NET1"
+        objCode.strFunction = g_objIRLibrary.Cast(Of clsIRCodeFile)().First(Function(objFile) objFile.Model = "NET1").IRCodes(0).strFunction
+        objCode.bytCodeType = g_bytCodeType.NorlaNorNet
+        With g_objConfigData.objSources(0)
+            .boolDefined = True
+            .strName = "LIGHTS"
+            .strMake = "ACME"
+            .strModel = "NET1"
+            .bytCodeType = g_bytCodeType.NorlaNorNet
+            .objMacros(g_bytDisplayPadKey.Play).boolDefined = True
+            .objMacros(g_bytDisplayPadKey.Play).strName = "ON"
+            .objMacros(g_bytDisplayPadKey.Play).objCodes = New clsConfigData.clsCode() {objCode}
+        End With
+        g_objMain.mnuViewMacros.PerformClick()
+        g_objMain.btnMacroUpdate.PerformClick()
+        Assert.Equal("LIGHTS ON", g_objConfigData.objSources(0).objMacros(g_bytDisplayPadKey.Play).objCodes(0).strNorlaNorNetString)
+    End Sub
+
+    ''' <summary>
+    ''' The add dialog (which nothing opens yet) wants a name, typed where the caret is.
+    ''' </summary>
+    <Fact>
+    Public Sub TheAddMacroDialogWantsAName()
+        Dim frmAdd As New fclsMacrosAdd
+        frmAdd.Show()
+        Assert.False(frmAdd.btnOK.Enabled)
+        TypeKeys(frmAdd, "txtName_KeyPress", frmAdd.txtName, "go")
+        frmAdd.txtName.SelectionStart = 0
+        TypeKeys(frmAdd, "txtName_KeyPress", frmAdd.txtName, "a")
+        Assert.Equal("AGO", frmAdd.txtName.Text)
+        Assert.True(frmAdd.btnOK.Enabled)
+        frmAdd.Close()
+    End Sub
+
 End Class
