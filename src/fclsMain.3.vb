@@ -1021,7 +1021,7 @@ Partial Public Class fclsMain
         Me.lvwZones.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.lvwZones.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.lvcZonesNumber, Me.lvcZonesName, Me.lvcZonesMaxVolume, Me.lvcZonesBalance, Me.lvcZonesBassEQ, Me.lvcZonesTrebleEQ, Me.lvcZonesAux})
-        Me.lvwZones.ContextMenu = Me.mnuContextZones
+        Me.lvwZones.ContextMenu = Me.mnuZones
         Me.lvwZones.FullRowSelect = True
         Me.lvwZones.GridLines = True
         Me.lvwZones.HideSelection = False

@@ -793,7 +793,7 @@ Partial Public Class fclsMain
     End Sub
     ''' <summary>
     ''' Nothing is printed when no configuration is open. Pages are drawn by pd_PrintPage, and any
-    ''' exception raised while printing is caught here.
+    ''' exception raised while printing is caught here and shown.
     ''' </summary>
     Private Sub mnuPrintSummary_Click(ByVal sender As Object, _
     ByVal e As EventArgs) _
@@ -810,7 +810,7 @@ Handles mnuPrintSummary.Click
             pd.Print()
 
         Catch ex As Exception
-
+            MessageBox.Show("Unable to print summary" & vbCrLf & ex.Message, "Concerto Configurator", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -93,6 +93,9 @@ Partial Public Class fclsMain
         ' Everything goes on one page. Rows below the bottom margin are not carried to another
         ' page.
         ev.HasMorePages = False
+        font8.Dispose()
+        font10.Dispose()
+        font12.Dispose()
 
     End Sub
 

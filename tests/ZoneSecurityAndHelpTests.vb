@@ -114,7 +114,8 @@ Public Class ZoneSecurityAndHelpTests
             Next
             Assert.True(intInk > 50)
         End Using
-        ' With no printer the menu item ends quietly.
+        ' With no printer the menu item says so.
+        AnswerMessage("Concerto Configurator", "OK")
         g_objMain.mnuPrintSummary.PerformClick()
     End Sub
 
