@@ -3,9 +3,6 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Partial Public Class fclsMain
     Inherits System.Windows.Forms.Form
-#Region " Windows Form Designer generated code "
-
-#End Region
     ''' <summary>
     ''' Rebuilds the macro list and hotspot tooltips for the selected source, keeping the user's
     ''' selection and scroll position. Does nothing when no source is selected.
