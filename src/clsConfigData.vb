@@ -266,7 +266,7 @@ Public Class clsConfigData
         Public intSlaveToZone As Integer
         Public intMaxVolume As Integer
         Public intBalance As Integer
-        Public intBaseEQ As Integer
+        Public intBassEQ As Integer
         Public intTrebleEQ As Integer
         Public intVolumeResetLevel As Integer
         Public boolAutoDim As Boolean
@@ -764,14 +764,14 @@ Public Class clsConfigData
             End If
             EncodeRawByte(bytData, iOff)
 
-            'BaseEQ
-            If objZone.intBaseEQ >= 0 Then
+            'BassEQ
+            If objZone.intBassEQ >= 0 Then
                 ' The magnitude goes in the top nibble and bit 7 marks negative values. Example:
                 ' -3 gives 3 * 16 + 128 = 176, which decodes as 11 and then -(11 - 8) = -3. Only
                 ' -7 to 8 fit; -8 gives 256 and overflows CByte.
-                bytData = CByte(objZone.intBaseEQ * 16)
+                bytData = CByte(objZone.intBassEQ * 16)
             Else
-                bytData = CByte((0 - objZone.intBaseEQ) * 16 + 128)
+                bytData = CByte((0 - objZone.intBassEQ) * 16 + 128)
             End If
             EncodeRawByte(bytData, iOff)
 
@@ -1069,7 +1069,7 @@ Public Class clsConfigData
                 .objZones(i).intBalance = data
                 data = .DecodeRawByte(iOff) \ 16
                 If data > 8 Then data = -(data - 8)
-                .objZones(i).intBaseEQ = data
+                .objZones(i).intBassEQ = data
                 data = .DecodeRawByte(iOff) \ 16
                 If data > 8 Then data = -(data - 8)
                 .objZones(i).intTrebleEQ = data

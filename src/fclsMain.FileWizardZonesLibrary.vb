@@ -481,7 +481,7 @@ Partial Public Class fclsMain
                     ' The negative section has no minus sign, so its digits show without a sign. A
                     ' balance of -3 shows "+3 Left", 3 shows "+3 Right" and 0 shows "Center".
                     lvwItem.SubItems.Add(.intBalance.ToString("+0 Right;+0 Left;Center"))
-                    lvwItem.SubItems.Add((2 * .intBaseEQ).ToString("+#0 dB;-#0 dB;0 dB"))
+                    lvwItem.SubItems.Add((2 * .intBassEQ).ToString("+#0 dB;-#0 dB;0 dB"))
                     lvwItem.SubItems.Add((2 * .intTrebleEQ).ToString("+#0 dB;-#0 dB;0 dB"))
                     Dim strFeatures As String = ""
                     If .boolAutoDim Then

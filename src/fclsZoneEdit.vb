@@ -17,7 +17,7 @@ Public Class fclsZoneEdit
             txtDescription.Text = .strDescription
             nudMaxVolume.Value = 2 * .intMaxVolume
             cboBalance.SelectedIndex = .intBalance + 7
-            nudBass.Value = 2 * .intBaseEQ
+            nudBass.Value = 2 * .intBassEQ
             nudTreble.Value = 2 * .intTrebleEQ
             ' A level of 0 is read back as -60, so that is what it shows.
             If .intVolumeResetLevel = 0 Then
@@ -58,7 +58,7 @@ Public Class fclsZoneEdit
             .strDescription = DisplayFilter(txtDescription.Text)
             .intMaxVolume = CInt(nudMaxVolume.Value) \ 2
             .intBalance = cboBalance.SelectedIndex - 7
-            .intBaseEQ = CInt(nudBass.Value) \ 2
+            .intBassEQ = CInt(nudBass.Value) \ 2
             .intTrebleEQ = CInt(nudTreble.Value) \ 2
             .intVolumeResetLevel = CInt(nudVolumeResetLevel.Value)
             .intSlaveToZone = CInt(nudSlaveToZone.Value)

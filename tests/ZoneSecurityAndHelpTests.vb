@@ -51,7 +51,7 @@ Public Class ZoneSecurityAndHelpTests
             Assert.Equal("KITCHEN", .strDescription)
             Assert.Equal(-10, .intMaxVolume)
             Assert.Equal(-2, .intBalance)
-            Assert.Equal(2, .intBaseEQ)
+            Assert.Equal(2, .intBassEQ)
             Assert.True(.boolAutoDim)
             Assert.Equal(CByte(2), .bytSourceEnable)
         End With
