@@ -26,7 +26,7 @@ Public Class clsConfigData
 
     Private m_boolReadOnly As Boolean = False
     'Get a sense of the entire structure in 1 shot
-    Private Const cm_intRawLength As Integer = 1024 * c_intPageSize
+    Private Const cm_intRawLength As Integer = c_intPageCount * c_intPageSize
     ''' <summary>
     ''' 1024 pages × 264 bytes = 270336 bytes.
     ''' </summary>
@@ -146,10 +146,10 @@ Public Class clsConfigData
     ''' EncodeRawFirmware writes every byte of this array, so its length fixes where the image ends.
     ''' GetFirmware replaces it with at most c_intMPUFirmwareSize bytes from the file.
     ''' </summary>
-    Private m_bytFirmwareMPU_Data() As Byte = New Byte((c_intMPUFirmwareSize + 1) - 1) {}
+    Private m_bytFirmwareMPU_Data() As Byte = New Byte(c_intMPUFirmwareSize) {}
     Private m_intFirmwareDPD_CRC As Integer = 0
     Private m_intFirmwareDPD_Version As Integer = 0
-    Private m_bytFirmwareDPD_Data() As Byte = New Byte((c_intDPDFirmwareSize + 1) - 1) {}
+    Private m_bytFirmwareDPD_Data() As Byte = New Byte(c_intDPDFirmwareSize) {}
 #End Region
 
 #Region "File Names and Project Names"
@@ -1148,8 +1148,8 @@ Public Class clsConfigData
                         .objSources(iSource).objMacros(iMacro).bytDisplay = Globals.g_bytMacroDisplay.Once
                         .objSources(iSource).objMacros(iMacro).boolTested = False
                     End If
-                    ' Display values above 3 are not accepted and fall back to Once.
-                    If .objSources(iSource).objMacros(iMacro).bytDisplay > 3 Then
+                    ' Display values above Never are not accepted and fall back to Once.
+                    If .objSources(iSource).objMacros(iMacro).bytDisplay > Globals.g_bytMacroDisplay.Never Then
                         .objSources(iSource).objMacros(iMacro).bytDisplay = Globals.g_bytMacroDisplay.Once
                     End If
                 Next
@@ -1680,9 +1680,9 @@ Public Class clsConfigData
         Dim arrstrMPU_FirmwareImages() As String = IO.Directory.GetFiles(IO.Path.GetDirectoryName(strFirmwareMPU_Filename), IO.Path.GetFileName(strFirmwareMPU_Filename))
         Dim strMPU_CurrentFirmwareImage As String
         Dim fsMPU As IO.FileStream
-        Dim bwMPU As IO.BinaryReader
+        Dim brMPU As IO.BinaryReader
         Dim fsDPD As IO.FileStream
-        Dim bwDPD As IO.BinaryReader
+        Dim brDPD As IO.BinaryReader
         Dim i As Integer
         ' If no file matches, the previous firmware data, version and CRC stay in place.
         If IsSomething(arrstrMPU_FirmwareImages) And arrstrMPU_FirmwareImages.GetLength(0) <> 0 Then
@@ -1696,11 +1696,11 @@ Public Class clsConfigData
             m_intFirmwareMPU_Version = (CInt(strMPU_CurrentFirmwareImage.Substring(14, 1)) * &H100 + CInt(strMPU_CurrentFirmwareImage.Substring(16, 2)))
             QualifyFileName(strMPU_CurrentFirmwareImage, g_intFileType.Firmware)
             fsMPU = New IO.FileStream(strMPU_CurrentFirmwareImage, IO.FileMode.Open, IO.FileAccess.Read)
-            bwMPU = New IO.BinaryReader(fsMPU)
+            brMPU = New IO.BinaryReader(fsMPU)
             ' A shorter file yields a shorter array, which shortens the firmware section of the
             ' image.
-            m_bytFirmwareMPU_Data = bwMPU.ReadBytes(c_intMPUFirmwareSize)
-            bwMPU.Close()
+            m_bytFirmwareMPU_Data = brMPU.ReadBytes(c_intMPUFirmwareSize)
+            brMPU.Close()
             fsMPU.Close()
             m_intFirmwareMPU_CRC = clsExternalComm.CalcCRC(m_bytFirmwareMPU_Data)
         End If
@@ -1717,9 +1717,9 @@ Public Class clsConfigData
             m_intFirmwareDPD_Version = (CInt(strDPD_CurrentFirmwareImage.Substring(14, 1)) * &H100 + CInt(strDPD_CurrentFirmwareImage.Substring(16, 2)))
             QualifyFileName(strDPD_CurrentFirmwareImage, g_intFileType.Firmware)
             fsDPD = New IO.FileStream(strDPD_CurrentFirmwareImage, IO.FileMode.Open, IO.FileAccess.Read)
-            bwDPD = New IO.BinaryReader(fsDPD)
-            m_bytFirmwareDPD_Data = bwDPD.ReadBytes(c_intDPDFirmwareSize)
-            bwDPD.Close()
+            brDPD = New IO.BinaryReader(fsDPD)
+            m_bytFirmwareDPD_Data = brDPD.ReadBytes(c_intDPDFirmwareSize)
+            brDPD.Close()
             fsDPD.Close()
             m_intFirmwareDPD_CRC = clsExternalComm.CalcCRC(m_bytFirmwareDPD_Data)
         End If
