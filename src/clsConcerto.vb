@@ -218,8 +218,8 @@ Public Class clsConcerto
         Do
             boolLoopError = False
 
-            m_intError = Receive(buf, 264, 500)
-            If Not m_intError = 264 Then
+            m_intError = Receive(buf, clsConfigData.c_intPageSize, 500)
+            If Not m_intError = clsConfigData.c_intPageSize Then
                 boolLoopError = True
             End If
             If boolLoopError = False Then
@@ -229,7 +229,7 @@ Public Class clsConcerto
                     boolLoopError = True
                 Else
                     ' The CRC arrives low byte first: bytes &H34, &H12 give &H1234 = 4660.
-                    bufCRCTX = CType(bufCRCRX(0) + bufCRCRX(1) * 256, Integer)
+                    bufCRCTX = bufCRCRX(0) + bufCRCRX(1) * 256
                 End If
             End If
 
@@ -244,10 +244,10 @@ Public Class clsConcerto
                 'ACK
                 m_intError = Send(CByte(6))
 
-                For intBytes = 0 To 263
+                For intBytes = 0 To clsConfigData.c_intPageSize - 1
                     ' Block n lands at offset n * 264; for example, block 3 fills bytes 792 to
                     ' 1055.
-                    config(intBlock * 264 + intBytes) = buf(intBytes)
+                    config(intBlock * clsConfigData.c_intPageSize + intBytes) = buf(intBytes)
                 Next
                 If intBlock = 0 Then
                     Status("Receiving Configuration", m_intStatusFlag.Good)
@@ -255,12 +255,12 @@ Public Class clsConcerto
 
                 If Globals.IsSomething(m_objProgressBar) Then
                     ' Block 512 shows 50. The last value set in the loop is 99, at block 1023.
-                    m_objProgressBar.Value = (intBlock * 100) \ 1024
+                    m_objProgressBar.Value = (intBlock * 100) \ clsConfigData.c_intPageCount
                 End If
                 intBlock += 1
             End If
 
-        Loop Until Now > dtmEnd Or intBlock = 1024
+        Loop Until Now > dtmEnd Or intBlock = clsConfigData.c_intPageCount
 
         ' Abort is checked only after the loop has ended.
         If m_boolAbort Then
@@ -269,7 +269,7 @@ Public Class clsConcerto
             Return False
         End If
 
-        If Now > dtmEnd Or Not intBlock = 1024 Then
+        If Now > dtmEnd Or Not intBlock = clsConfigData.c_intPageCount Then
             Status("Error getting configuration from Concerto", m_intStatusFlag.Bad)
             Return False
         End If
@@ -301,8 +301,8 @@ Public Class clsConcerto
     ''' <summary>
     ''' The default Length is 1024 packets * 264 = 270336.
     ''' </summary>
-    Public Function SendConfig(ByVal config() As Byte, Optional ByVal Length As Integer = 270336) As Boolean
-        Dim buf1() As Byte
+    Public Function SendConfig(ByVal config() As Byte, Optional ByVal Length As Integer = clsConfigData.c_intPageCount * clsConfigData.c_intPageSize) As Boolean
+        Dim bufReply() As Byte
         Dim intBytes As Integer
         Dim intBlock As Integer
 
@@ -342,15 +342,15 @@ Public Class clsConcerto
             Return False
         End If
 
-        m_intError = Receive(buf1, 4, 500)
+        m_intError = Receive(bufReply, 4, 500)
         If m_intError <> 4 Then
             DoError(".SendConfig Receive", m_intError, m_intStatusFlag.Bad)
             Status("Error communicating with Concerto", m_intStatusFlag.Bad)
             Return False
         End If
 
-        If Not buf1(0) = Asc("#"c) Or Not buf1(1) = Asc("O"c) Or Not buf1(2) = Asc("K"c) Then
-            Status(".SendConfig Receive Invalid=" & Chr(buf1(0)) & Chr(buf1(1)) & Chr(buf1(2)), m_intStatusFlag.Normal)
+        If Not bufReply(0) = Asc("#"c) Or Not bufReply(1) = Asc("O"c) Or Not bufReply(2) = Asc("K"c) Then
+            Status(".SendConfig Receive Invalid=" & Chr(bufReply(0)) & Chr(bufReply(1)) & Chr(bufReply(2)), m_intStatusFlag.Normal)
             Status("Error communicating with Concerto", m_intStatusFlag.Bad)
             Return False
         End If
@@ -380,7 +380,7 @@ Public Class clsConcerto
         Globals.Delay(500)
 
         Status("Sending Configuration", m_intStatusFlag.Warning)
-        Dim buf(263) As Byte
+        Dim buf(clsConfigData.c_intPageSize - 1) As Byte
         Dim bufCRCTX(1) As Byte
         Dim bufCRCCalc As Integer
         Dim dtm As DateTime
@@ -389,7 +389,7 @@ Public Class clsConcerto
         intBlock = 0
 
         ' Rounds up: 270336 gives 1024 packets, and 1000 gives 4.
-        intPacketTotal = (Length + 263) \ 264     '264 character packet for concerto
+        intPacketTotal = (Length + clsConfigData.c_intPageSize - 1) \ clsConfigData.c_intPageSize     '264 character packet for concerto
         intPacket = 0
         ' Header block: "XxX", then the packet count low byte first at offsets 3 and 4, then
         ' zeros. For 1024 packets, buf(3) = 0 and buf(4) = 4.
@@ -398,7 +398,7 @@ Public Class clsConcerto
         buf(2) = Asc("X"c)
         buf(3) = CType(intPacketTotal And 255, Byte)
         buf(4) = CType(intPacketTotal \ 256 And 255, Byte)
-        For intBytes = 5 To 263
+        For intBytes = 5 To clsConfigData.c_intPageSize - 1
             buf(intBytes) = 0
         Next
         bufCRCCalc = CalcCRC(buf)
@@ -409,7 +409,7 @@ Public Class clsConcerto
         bufCRCTX(0) = CType(bufCRCTX(0) Xor 255, Byte)
         ' Send failures on the header block are only reported; the transfer carries on.
         m_intError = Send(buf)
-        If Not m_intError = 264 Then
+        If Not m_intError = clsConfigData.c_intPageSize Then
             MessageBox.Show("1a")
         End If
 
@@ -418,19 +418,19 @@ Public Class clsConcerto
             MessageBox.Show("2a")
         End If
         ' No reply within the timeout counts as NAK.
-        m_intError = Receive(buf1, 1, 500)
+        m_intError = Receive(bufReply, 1, 500)
         'NAK
-        If Not m_intError = 1 Then buf1(0) = 21
+        If Not m_intError = 1 Then bufReply(0) = 21
 
         ' A NAK to the header makes this side send all 1024 blocks whatever Length says, so config
         ' must then hold 270336 bytes.
-        If buf1(0) = 21 Then intPacketTotal = 1024
+        If bufReply(0) = 21 Then intPacketTotal = clsConfigData.c_intPageCount
 
         Do
-            For intBytes = 0 To 263
+            For intBytes = 0 To clsConfigData.c_intPageSize - 1
                 ' The final block is always copied whole. config must therefore hold
                 ' intPacketTotal * 264 bytes, even when Length is not a multiple of 264.
-                buf(intBytes) = CType(config(intBlock * 264 + intBytes), Byte)
+                buf(intBytes) = config(intBlock * clsConfigData.c_intPageSize + intBytes)
             Next
 
 
@@ -439,7 +439,7 @@ Public Class clsConcerto
             bufCRCTX(1) = CType((bufCRCCalc \ 256) And 255, Byte)
 
             m_intError = Send(buf)
-            If Not m_intError = 264 Then
+            If Not m_intError = clsConfigData.c_intPageSize Then
                 MessageBox.Show("1")
                 Exit Do
             End If
@@ -452,11 +452,11 @@ Public Class clsConcerto
             End If
 
 
-            m_intError = Receive(buf1, 1, 500)
-            If Not m_intError = 1 Then buf1(0) = 21
+            m_intError = Receive(bufReply, 1, 500)
+            If Not m_intError = 1 Then bufReply(0) = 21
 
             'ACK
-            If buf1(0) = 6 Then
+            If bufReply(0) = 6 Then
                 intBlock += 1
                 ' intPacket counts consecutive failures of the current block and starts again at
                 ' zero after each ACK.
@@ -470,7 +470,7 @@ Public Class clsConcerto
                 End If
             Else
                 intPacket += 1
-                Status("CRC Error=" & m_intError & "rx=" & buf1(0) & ", iB=" & intBlock, m_intStatusFlag.Bad)
+                Status("CRC Error=" & m_intError & "rx=" & bufReply(0) & ", iB=" & intBlock, m_intStatusFlag.Bad)
                 ' After 50 failures on one block, the first time round sets SlowSend, stores it,
                 ' waits 5000 and restarts from the header. If this happens while the flag is
                 ' already True, the transfer gives up.
