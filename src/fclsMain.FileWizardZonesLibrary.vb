@@ -332,8 +332,8 @@ Partial Public Class fclsMain
     ' Modified   : None
     Private Sub fclsMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim bytCount As Byte
-        Dim strIRFileName As String
-        Dim strDisplayPadFileName As String
+        Dim strInstallationFileName As String
+        Dim strSerialInterfaceFileName As String
         Dim objHotSpot As ctrlHotSpot
 
         ' The library list is built once before the first tab is shown.
@@ -383,7 +383,7 @@ Partial Public Class fclsMain
         m_hotKeys(39) = Me.hotMacrosVolumeDown
 
 
-        For bytCount = CType(Globals.g_bytDisplayPadKey.Zero, Byte) To CType(39, Byte)
+        For bytCount = Globals.g_bytDisplayPadKey.Zero To Globals.g_bytDisplayPadKey.VolumeDown
 
             objHotSpot = m_hotKeys(bytCount)
             If IsSomething(objHotSpot) Then
@@ -413,13 +413,13 @@ Partial Public Class fclsMain
             End If
         Next bytCount
 
-        strIRFileName = "NorlaNor Concerto Manual.pdf"
-        QualifyFileName(strIRFileName, g_intFileType.Documentation)
-        mnuHelpInstallation.Enabled = IO.File.Exists(strIRFileName)
+        strInstallationFileName = "NorlaNor Concerto Manual.pdf"
+        QualifyFileName(strInstallationFileName, g_intFileType.Documentation)
+        mnuHelpInstallation.Enabled = IO.File.Exists(strInstallationFileName)
 
-        strDisplayPadFileName = "NorlaNor Concerto Control IDD.pdf"
-        QualifyFileName(strDisplayPadFileName, g_intFileType.Documentation)
-        mnuHelpSerialInterface.Enabled = IO.File.Exists(strDisplayPadFileName)
+        strSerialInterfaceFileName = "NorlaNor Concerto Control IDD.pdf"
+        QualifyFileName(strSerialInterfaceFileName, g_intFileType.Documentation)
+        mnuHelpSerialInterface.Enabled = IO.File.Exists(strSerialInterfaceFileName)
     End Sub
 
 
@@ -598,12 +598,12 @@ Partial Public Class fclsMain
         Dim lvwItemSelected As ListViewItem
         Dim objIRCodeFile As clsIRCodeFile
         Dim lvwItem As ListViewItem
-        Dim bytIndexSelected As Integer
+        Dim intTopIndex As Integer
 
         ' The selected row and the row at the top of the view are recorded before the list is
         ' cleared, so both can be restored after the rebuild.
         intSelectedIndex = -1
-        bytIndexSelected = 0
+        intTopIndex = 0
 
         If IsSomething(Me.lvwIRlibrary.SelectedIndices) Then
             If Me.lvwIRlibrary.SelectedIndices.Count <> 0 Then
@@ -612,9 +612,9 @@ Partial Public Class fclsMain
         End If
 
         If lvwIRlibrary.Items.Count <> 0 Then
-            For bytIndexSelected = 0 To lvwIRlibrary.Items.Count - 1
-                If lvwIRlibrary.Items(bytIndexSelected) Is lvwIRlibrary.TopItem Then Exit For
-            Next bytIndexSelected
+            For intTopIndex = 0 To lvwIRlibrary.Items.Count - 1
+                If lvwIRlibrary.Items(intTopIndex) Is lvwIRlibrary.TopItem Then Exit For
+            Next intTopIndex
         End If
 
         lvwIRlibrary.Items.Clear()
@@ -642,14 +642,14 @@ Partial Public Class fclsMain
         End If
 
         ' Scroll the list back to the item that was at the top before the reload
-        If bytIndexSelected <> 0 And lvwIRlibrary.Items.Count <> 0 Then
+        If intTopIndex <> 0 And lvwIRlibrary.Items.Count <> 0 Then
 
             ' Each row is brought into view in turn until the remembered row is the top item,
             ' which restores the earlier scroll position.
             For Each lvwItemSelected In Me.lvwIRlibrary.Items
                 lvwItemSelected.EnsureVisible()
 
-                If lvwIRlibrary.Items(bytIndexSelected) Is lvwIRlibrary.TopItem Then
+                If lvwIRlibrary.Items(intTopIndex) Is lvwIRlibrary.TopItem Then
 
                     Exit Sub
 
@@ -707,8 +707,8 @@ Partial Public Class fclsMain
         objfclsIRLibraryAdd.boolInitSelections = False
         objfclsIRLibraryAdd.Text = "IR Library Edit"
         If objfclsIRLibraryAdd.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            Dim extCarrier As Single
-            extCarrier = Single.Parse(objfclsIRLibraryAdd.cboCarrier.Text)
+            Dim sngCarrier As Single
+            sngCarrier = Single.Parse(objfclsIRLibraryAdd.cboCarrier.Text)
             ' The search starts at element 1, so element 0 of cg_strStandardComponentTypes never
             ' matches. Text found nowhere becomes Custom, and the typed text is kept as
             ' TypeString.
@@ -717,7 +717,7 @@ Partial Public Class fclsMain
             If intTypeIndex < 0 Then
                 bytStandardComponentType = g_bytStandardComponentType.Custom
             Else
-                bytStandardComponentType = CType(CByte(intTypeIndex), g_bytStandardComponentType)
+                bytStandardComponentType = CType(intTypeIndex, g_bytStandardComponentType)
             End If
 
             ' The file name is captured before Copy so the check below can tell whether Copy moved
@@ -729,7 +729,7 @@ Partial Public Class fclsMain
             If bytStandardComponentType = g_bytStandardComponentType.Custom Then
                 objIRCodeFile.TypeString = objfclsIRLibraryAdd.cboType.Text
             End If
-            objIRCodeFile.Carrier = extCarrier
+            objIRCodeFile.Carrier = sngCarrier
 
             If IsSomething(objIRCodeFile.IRCodes) Then
                 If objIRCodeFile.IRCodes.GetLength(0) <> 0 Then
@@ -757,19 +757,19 @@ Partial Public Class fclsMain
     Private Sub LibraryAdd()
         Dim objIRCodeFile As clsIRCodeFile
         Dim objfclsIRLibraryAdd As fclsIRLibraryAdd
-        Dim extCarrier As Single
+        Dim sngCarrier As Single
         Dim bytStandardComponentType As g_bytStandardComponentType
 
         objfclsIRLibraryAdd = New fclsIRLibraryAdd
         If objfclsIRLibraryAdd.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             objIRCodeFile = New clsIRCodeFile
-            extCarrier = Single.Parse(objfclsIRLibraryAdd.cboCarrier.Text)
+            sngCarrier = Single.Parse(objfclsIRLibraryAdd.cboCarrier.Text)
             Dim intTypeIndex As Integer = Array.IndexOf(cg_strStandardComponentTypes, _
                 objfclsIRLibraryAdd.cboType.Text, 1)
             If intTypeIndex < 0 Then
                 bytStandardComponentType = g_bytStandardComponentType.Custom
             Else
-                bytStandardComponentType = CType(CByte(intTypeIndex), g_bytStandardComponentType)
+                bytStandardComponentType = CType(intTypeIndex, g_bytStandardComponentType)
             End If
             objIRCodeFile.Init(objfclsIRLibraryAdd.cboMake.Text, objfclsIRLibraryAdd.txtModel.Text, _
                 bytStandardComponentType)
@@ -777,7 +777,7 @@ Partial Public Class fclsMain
                 objIRCodeFile.TypeString = objfclsIRLibraryAdd.cboType.Text
             End If
             objIRCodeFile.Toggle = g_bytCodeToggle.Unknown
-            objIRCodeFile.Carrier = extCarrier
+            objIRCodeFile.Carrier = sngCarrier
             objIRCodeFile.Write("")
             ' A new code file starts with an unknown toggle setting.
             objIRCodeFile = Nothing

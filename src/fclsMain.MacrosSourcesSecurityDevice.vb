@@ -178,97 +178,97 @@ Partial Public Class fclsMain
     Private Sub btnMacroUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMacroUpdate.Click
         ' This function will search each defined macro for the presence of the proper
         ' IR function code data and correct it, if neccesary.
-        Dim intLib As Integer
+        Dim intCode As Integer
         Dim objMacro As clsConfigData.clsMacro
-        Dim objIRC As clsIRCodeFile
-        Dim objIRF As clsIRCodeFile.clsIRCode
+        Dim objIRCodeFile As clsIRCodeFile
+        Dim objIRCode As clsIRCodeFile.clsIRCode
         Dim objCode As clsConfigData.clsCode
-        Dim intsrc As Integer = MacrosSource()
+        Dim intSource As Integer = MacrosSource()
         Dim intI As Integer
         Dim intJ As Integer
         Dim boolSaveNeeded As Boolean
         Dim boolMatch As Boolean
-        If intsrc < 0 Then Exit Sub
-        If IsSomething(g_objConfigData.objSources(intsrc).objMacros) Then
-            If g_objConfigData.objSources(intsrc).objMacros.Length = 0 Then Exit Sub
+        If intSource < 0 Then Exit Sub
+        If IsSomething(g_objConfigData.objSources(intSource).objMacros) Then
+            If g_objConfigData.objSources(intSource).objMacros.Length = 0 Then Exit Sub
             ' Run through all the macros for the correct source.
-            For intI = 0 To g_objConfigData.objSources(intsrc).objMacros.GetUpperBound(0)
+            For intI = 0 To g_objConfigData.objSources(intSource).objMacros.GetUpperBound(0)
                 ' get the macro.
-                objMacro = g_objConfigData.objSources(intsrc).objMacros(intI)
+                objMacro = g_objConfigData.objSources(intSource).objMacros(intI)
                 If IsSomething(objMacro.objCodes) Then
                     If objMacro.objCodes.Length <> 0 Then
-                        For intLib = 0 To objMacro.objCodes.GetUpperBound(0)
+                        For intCode = 0 To objMacro.objCodes.GetUpperBound(0)
                             ' Find the match in the library.
                             boolMatch = False
                             If IsSomething(g_objIRLibrary) Then
-                                For Each objIRC In g_objIRLibrary
+                                For Each objIRCodeFile In g_objIRLibrary
                                     ' Find the match in the IR File.
-                                    If (objIRC.Make = objMacro.objCodes(intLib).strMake) And (objIRC.Model = objMacro.objCodes(intLib).strModel) Then
-                                        If IsSomething(objIRC.IRCodes) Then
+                                    If (objIRCodeFile.Make = objMacro.objCodes(intCode).strMake) And (objIRCodeFile.Model = objMacro.objCodes(intCode).strModel) Then
+                                        If IsSomething(objIRCodeFile.IRCodes) Then
                                             ' Now match the function.
-                                            For Each objIRF In objIRC.IRCodes
-                                                If objIRF.strFunction = objMacro.objCodes(intLib).strFunction Then
+                                            For Each objIRCode In objIRCodeFile.IRCodes
+                                                If objIRCode.strFunction = objMacro.objCodes(intCode).strFunction Then
                                                     ' Correct all the data.
                                                     objCode = New clsConfigData.clsCode
-                                                    objCode.bytDefaultKey = objIRF.bytDefaultKey
+                                                    objCode.bytDefaultKey = objIRCode.bytDefaultKey
                                                     ' The delay is reset to 1 and the tested flag is
                                                     ' cleared, so these values are not kept from the
                                                     ' stored code.
                                                     objCode.bytMacroDelay = 1
-                                                    objCode.bytMacroRepeats = objIRF.bytRepeat
-                                                    objCode.bytRepeat = objIRF.bytRepeat
-                                                    objCode.bytCodeType = objIRC.CodeType
-                                                    objCode.bytCarrierDivisor = objIRC.CarrierDivisor
+                                                    objCode.bytMacroRepeats = objIRCode.bytRepeat
+                                                    objCode.bytRepeat = objIRCode.bytRepeat
+                                                    objCode.bytCodeType = objIRCodeFile.CodeType
+                                                    objCode.bytCarrierDivisor = objIRCodeFile.CarrierDivisor
                                                     objCode.bytTested = 0
                                                     ' Any toggle value other than Yes is stored as No.
-                                                    If objIRC.Toggle = Globals.g_bytCodeToggle.Yes Then
+                                                    If objIRCodeFile.Toggle = Globals.g_bytCodeToggle.Yes Then
                                                         objCode.bytToggling = Globals.g_bytCodeToggle.Yes
                                                     Else
                                                         objCode.bytToggling = Globals.g_bytCodeToggle.No
                                                     End If
-                                                    objCode.bytType = objIRC.Type
-                                                    objCode.bytCodeType = objIRC.CodeType
-                                                    objCode.strNorlaNorNetString = objIRF.strNorlaNorNet
-                                                    objCode.intPacket1DeadTime = objIRF.intPacket1DeadTime
-                                                    objCode.intPacket2DeadTime = objIRF.intPacket2DeadTime
-                                                    objCode.intTogglePacket1DeadTime = objIRF.intTogglePacket1DeadTime
-                                                    objCode.intTogglePacket2DeadTime = objIRF.intTogglePacket2DeadTime
-                                                    objCode.strCustomType = objIRC.TypeString
-                                                    objCode.strFunction = objIRF.strFunction
-                                                    objCode.strMake = objIRC.Make
-                                                    objCode.strModel = objIRC.Model
+                                                    objCode.bytType = objIRCodeFile.Type
+                                                    objCode.bytCodeType = objIRCodeFile.CodeType
+                                                    objCode.strNorlaNorNetString = objIRCode.strNorlaNorNet
+                                                    objCode.intPacket1DeadTime = objIRCode.intPacket1DeadTime
+                                                    objCode.intPacket2DeadTime = objIRCode.intPacket2DeadTime
+                                                    objCode.intTogglePacket1DeadTime = objIRCode.intTogglePacket1DeadTime
+                                                    objCode.intTogglePacket2DeadTime = objIRCode.intTogglePacket2DeadTime
+                                                    objCode.strCustomType = objIRCodeFile.TypeString
+                                                    objCode.strFunction = objIRCode.strFunction
+                                                    objCode.strMake = objIRCodeFile.Make
+                                                    objCode.strModel = objIRCodeFile.Model
                                                     ' Packet bytes are copied into new arrays so the
                                                     ' configuration does not hold the library's arrays.
                                                     ' A packet the library lacks stays unset on the new
                                                     ' code.
-                                                    If IsSomething(objIRF.bytPacket1) Then
-                                                        ReDim objCode.bytPacket1(objIRF.bytPacket1.GetUpperBound(0))
-                                                        For intJ = 0 To objIRF.bytPacket1.GetUpperBound(0)
-                                                            objCode.bytPacket1(intJ) = objIRF.bytPacket1(intJ)
+                                                    If IsSomething(objIRCode.bytPacket1) Then
+                                                        ReDim objCode.bytPacket1(objIRCode.bytPacket1.GetUpperBound(0))
+                                                        For intJ = 0 To objIRCode.bytPacket1.GetUpperBound(0)
+                                                            objCode.bytPacket1(intJ) = objIRCode.bytPacket1(intJ)
                                                         Next
                                                     End If
-                                                    If IsSomething(objIRF.bytPacket2) Then
-                                                        ReDim objCode.bytPacket2(objIRF.bytPacket2.GetUpperBound(0))
-                                                        For intJ = 0 To objIRF.bytPacket2.GetUpperBound(0)
-                                                            objCode.bytPacket2(intJ) = objIRF.bytPacket2(intJ)
+                                                    If IsSomething(objIRCode.bytPacket2) Then
+                                                        ReDim objCode.bytPacket2(objIRCode.bytPacket2.GetUpperBound(0))
+                                                        For intJ = 0 To objIRCode.bytPacket2.GetUpperBound(0)
+                                                            objCode.bytPacket2(intJ) = objIRCode.bytPacket2(intJ)
                                                         Next
                                                     End If
-                                                    If IsSomething(objIRF.bytTogglePacket1) Then
-                                                        ReDim objCode.bytTogglePacket1(objIRF.bytTogglePacket1.GetUpperBound(0))
-                                                        For intJ = 0 To objIRF.bytTogglePacket1.GetUpperBound(0)
-                                                            objCode.bytTogglePacket1(intJ) = objIRF.bytTogglePacket1(intJ)
+                                                    If IsSomething(objIRCode.bytTogglePacket1) Then
+                                                        ReDim objCode.bytTogglePacket1(objIRCode.bytTogglePacket1.GetUpperBound(0))
+                                                        For intJ = 0 To objIRCode.bytTogglePacket1.GetUpperBound(0)
+                                                            objCode.bytTogglePacket1(intJ) = objIRCode.bytTogglePacket1(intJ)
                                                         Next
                                                     End If
-                                                    If IsSomething(objIRF.bytTogglePacket2) Then
-                                                        ReDim objCode.bytTogglePacket2(objIRF.bytTogglePacket2.GetUpperBound(0))
-                                                        For intJ = 0 To objIRF.bytTogglePacket2.GetUpperBound(0)
-                                                            objCode.bytTogglePacket2(intJ) = objIRF.bytTogglePacket2(intJ)
+                                                    If IsSomething(objIRCode.bytTogglePacket2) Then
+                                                        ReDim objCode.bytTogglePacket2(objIRCode.bytTogglePacket2.GetUpperBound(0))
+                                                        For intJ = 0 To objIRCode.bytTogglePacket2.GetUpperBound(0)
+                                                            objCode.bytTogglePacket2(intJ) = objIRCode.bytTogglePacket2(intJ)
                                                         Next
                                                     End If
                                                     ' Replaces the whole code object at the same
                                                     ' position, so the macro's code count and code order
                                                     ' are unchanged.
-                                                    objMacro.objCodes(intLib) = objCode
+                                                    objMacro.objCodes(intCode) = objCode
                                                     boolMatch = True
                                                     boolSaveNeeded = True
                                                     ' This leaves only the function loop. boolMatch then
@@ -282,7 +282,7 @@ Partial Public Class fclsMain
                                         End If
                                     End If
                                     If boolMatch Then Exit For
-                                Next 'objIrc
+                                Next 'objIRCodeFile
                             End If 'IsSomething(g_objirlibrary)
                         Next
                     End If
@@ -479,11 +479,11 @@ Partial Public Class fclsMain
             If Not boolExists AndAlso IsSomething(objLib) AndAlso IsSomething(objLib.IRCodes) AndAlso (objLib.IRCodes.Length <> 0) Then
                 ' Set up the preset macros.
                 Dim bytDPK As Globals.g_bytDisplayPadKey
-                ' For each key from Zero to 34, the first non-empty library function whose default
+                ' For each key from Zero to PowerOff, the first non-empty library function whose default
                 ' key equals that key becomes a one-code macro. The macro is named with the
                 ' filtered function name. Keys with no such function keep what the new source gave
                 ' them.
-                For bytDPK = Globals.g_bytDisplayPadKey.Zero To 34
+                For bytDPK = Globals.g_bytDisplayPadKey.Zero To Globals.g_bytDisplayPadKey.PowerOff
                     For Each objFunction As clsIRCodeFile.clsIRCode In objLib.IRCodes
                         If Not (objFunction.IsEmpty) AndAlso (objFunction.bytDefaultKey = bytDPK) Then
                             Globals.g_objConfigData.objSources(intSource).objMacros(bytDPK).boolDefined = True
@@ -686,17 +686,17 @@ Partial Public Class fclsMain
     ''' the updated system version. The connection is closed whether or not it opened.
     ''' </summary>
     Private Sub btnUpdateSystem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateSystem.Click
-        Dim cncrt As New clsConcerto
+        Dim objConcerto As New clsConcerto
         Dim boolSuccess As Boolean
-        boolSuccess = cncrt.Open()
+        boolSuccess = objConcerto.Open()
         If boolSuccess Then
             Dim fclsU As New fclsUpdateConcerto
             fclsU.Show()
-            cncrt.SetStatusControl(fclsU.lvwStatus)
-            cncrt.SetProgressBar(fclsU.progStatus)
+            objConcerto.SetStatusControl(fclsU.lvwStatus)
+            objConcerto.SetProgressBar(fclsU.progStatus)
             ' Update the system version.
             g_objConfigData.UpdateSysVer()
-            boolSuccess = cncrt.SendConfig(g_objConfigData.Raw, g_objConfigData.Length)
+            boolSuccess = objConcerto.SendConfig(g_objConfigData.Raw, g_objConfigData.Length)
             Me.UpdateTitle()
             If Not boolSuccess Then
                 MessageBox.Show( _
@@ -716,7 +716,7 @@ Partial Public Class fclsMain
                 MessageBoxIcon.Exclamation _
             )
         End If
-        cncrt.Close()
+        objConcerto.Close()
     End Sub
 
     ''' <summary>
@@ -726,17 +726,17 @@ Partial Public Class fclsMain
     ''' </summary>
     Private Sub btnStartRetrieve_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStartRetrieve.Click
         ' Retrieve the configuration from Concerto.
-        Dim cncrt As New clsConcerto
+        Dim objConcerto As New clsConcerto
         Dim boolSuccess As Boolean
         ' Create a new configuration file to overwrite existing values.
         g_objConfigData = New clsConfigData
-        boolSuccess = cncrt.Open()
+        boolSuccess = objConcerto.Open()
         If boolSuccess Then
             Dim fclsU As New fclsUpdateConcerto
             fclsU.Show()
-            cncrt.SetStatusControl(fclsU.lvwStatus)
-            cncrt.SetProgressBar(fclsU.progStatus)
-            boolSuccess = cncrt.ReceiveConfig(g_objConfigData.Raw)
+            objConcerto.SetStatusControl(fclsU.lvwStatus)
+            objConcerto.SetProgressBar(fclsU.progStatus)
+            boolSuccess = objConcerto.ReceiveConfig(g_objConfigData.Raw)
             fclsU.Close()
             If boolSuccess Then
                 ' If decode is successfull,
@@ -761,7 +761,7 @@ Partial Public Class fclsMain
                 MessageBoxIcon.Exclamation _
             )
         End If
-        cncrt.Close()
+        objConcerto.Close()
         ' On success the second tab is selected.
         If boolSuccess Then
             ' It was successfull, so make sure the First Time tab is disabled
