@@ -11,11 +11,11 @@ Partial Public Class fclsMain
     ''' 6 sources, all on a single page.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal ev As PrintPageEventArgs)
-        ' All three fonts are 12-point monospace and differ only in style, so font12's height
+        ' All three fonts are 12-point monospace and differ only in style, so fontHeading's height
         ' serves as the line step for every row.
-        Dim font8 As New System.Drawing.Font(FontFamily.GenericMonospace, 12)
-        Dim font10 As New System.Drawing.Font(font8, FontStyle.Bold)
-        Dim font12 As New System.Drawing.Font(font8, FontStyle.Underline Or FontStyle.Bold)
+        Dim fontText As New System.Drawing.Font(FontFamily.GenericMonospace, 12)
+        Dim fontBold As New System.Drawing.Font(fontText, FontStyle.Bold)
+        Dim fontHeading As New System.Drawing.Font(fontText, FontStyle.Underline Or FontStyle.Bold)
 
         Dim lines As Single = ev.MarginBounds.Top
         Dim stext As String
@@ -25,27 +25,27 @@ Partial Public Class fclsMain
 
         'Display Controller Name
         stext = Me.Text
-        sizef = ev.Graphics.MeasureString(stext, font10)
-        ev.Graphics.DrawString(stext, font10, _
+        sizef = ev.Graphics.MeasureString(stext, fontBold)
+        ev.Graphics.DrawString(stext, fontBold, _
             System.Drawing.Brushes.Black, (ev.PageBounds.Width - sizef.Width) / 2, lines, New StringFormat())
 
         'Advance to next line
-        lines += (font12.GetHeight(ev.Graphics) * 2)
+        lines += (fontHeading.GetHeight(ev.Graphics) * 2)
 
         'Print Zone Headers
-        sizef = ev.Graphics.MeasureString("XX XXXXXXXXXXXXXXXXXXXX", font12)
+        sizef = ev.Graphics.MeasureString("XX XXXXXXXXXXXXXXXXXXXX", fontHeading)
         ' Centers a 24-character template of a 2-digit number, a space and 20 name characters, so
         ' the block is centered by width rather than by the actual names. Longer names run past
         ' its right edge.
         x = (ev.PageBounds.Width - sizef.Width) / 2
-        sizef = ev.Graphics.MeasureString("XX ", font12)
+        sizef = ev.Graphics.MeasureString("XX ", fontHeading)
         ' The name column starts after "XX " so two-digit numbers never overlap the names.
-        Dim intNameX As Single = x + sizef.Width
-        ev.Graphics.DrawString("# ", font12, Brushes.Black, x, lines, New StringFormat)
-        ev.Graphics.DrawString("Zone Description", font12, Brushes.Black, intNameX, lines, New StringFormat)
+        Dim sngNameX As Single = x + sizef.Width
+        ev.Graphics.DrawString("# ", fontHeading, Brushes.Black, x, lines, New StringFormat)
+        ev.Graphics.DrawString("Zone Description", fontHeading, Brushes.Black, sngNameX, lines, New StringFormat)
 
         'Advance to next line
-        lines += font12.GetHeight(ev.Graphics)
+        lines += fontHeading.GetHeight(ev.Graphics)
 
         Dim intLoop As Integer
 
@@ -54,48 +54,48 @@ Partial Public Class fclsMain
         For intLoop = 1 To 20
             'Print Zone Data
             stext = intLoop.ToString
-            ev.Graphics.DrawString(stext, font10, Brushes.Black, x, lines, New StringFormat)
+            ev.Graphics.DrawString(stext, fontBold, Brushes.Black, x, lines, New StringFormat)
             If g_objConfigData.objZones(intLoop - 1).strDescription <> "" Then
-                ev.Graphics.DrawString(g_objConfigData.objZones(intLoop - 1).strDescription, font8, Brushes.Black, intNameX, lines, New StringFormat)
+                ev.Graphics.DrawString(g_objConfigData.objZones(intLoop - 1).strDescription, fontText, Brushes.Black, sngNameX, lines, New StringFormat)
             End If
             'Advance to next line
-            lines += font12.GetHeight(ev.Graphics)
+            lines += fontHeading.GetHeight(ev.Graphics)
         Next
 
         'Advance to next line
-        lines += (font12.GetHeight(ev.Graphics) * 2)
+        lines += (fontHeading.GetHeight(ev.Graphics) * 2)
 
         'Print Source Headers
-        sizef = ev.Graphics.MeasureString("XX XXXXXXXXXXXXXXXXXXXX", font12)
+        sizef = ev.Graphics.MeasureString("XX XXXXXXXXXXXXXXXXXXXX", fontHeading)
         ' Uses the same template as the zone table so both tables share the same column positions.
         x = (ev.PageBounds.Width - sizef.Width) / 2
-        sizef = ev.Graphics.MeasureString("XX ", font12)
-        intNameX = x + sizef.Width
-        ev.Graphics.DrawString("# ", font12, Brushes.Black, x, lines, New StringFormat)
-        ev.Graphics.DrawString("Source Description ", font12, Brushes.Black, intNameX, lines, New StringFormat)
+        sizef = ev.Graphics.MeasureString("XX ", fontHeading)
+        sngNameX = x + sizef.Width
+        ev.Graphics.DrawString("# ", fontHeading, Brushes.Black, x, lines, New StringFormat)
+        ev.Graphics.DrawString("Source Description ", fontHeading, Brushes.Black, sngNameX, lines, New StringFormat)
 
         'Advance to next line
-        lines += font12.GetHeight(ev.Graphics)
+        lines += fontHeading.GetHeight(ev.Graphics)
 
         ' Rows 1 to 6 read objSources(0) to objSources(5). Undefined sources print their number
         ' only.
         For intLoop = 1 To 6
             'Print Source Data
             stext = intLoop.ToString
-            ev.Graphics.DrawString(stext, font10, Brushes.Black, x, lines, New StringFormat)
+            ev.Graphics.DrawString(stext, fontBold, Brushes.Black, x, lines, New StringFormat)
             If g_objConfigData.objSources(intLoop - 1).boolDefined Then
-                ev.Graphics.DrawString(g_objConfigData.objSources(intLoop - 1).strName, font8, Brushes.Black, intNameX, lines, New StringFormat)
+                ev.Graphics.DrawString(g_objConfigData.objSources(intLoop - 1).strName, fontText, Brushes.Black, sngNameX, lines, New StringFormat)
             End If
             'Advance to next line
-            lines += font12.GetHeight(ev.Graphics)
+            lines += fontHeading.GetHeight(ev.Graphics)
         Next
 
         ' Everything goes on one page. Rows below the bottom margin are not carried to another
         ' page.
         ev.HasMorePages = False
-        font8.Dispose()
-        font10.Dispose()
-        font12.Dispose()
+        fontText.Dispose()
+        fontBold.Dispose()
+        fontHeading.Dispose()
 
     End Sub
 
