@@ -29,7 +29,7 @@ Public Class fclsMacrosEdit
         Dim objCode As clsIRCodeFile.clsIRCode
     End Structure
 
-    Private Sub fclsDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDone.Click
+    Private Sub btnDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDone.Click
 
 
         ' DialogResult must be OK before Close so the caller knows to read objMacro.
@@ -76,7 +76,7 @@ Public Class fclsMacrosEdit
     Private Sub FillTree()
         Dim objCodeFile As clsIRCodeFile
         Dim objCode As clsIRCodeFile.clsIRCode
-        Dim nView As TreeNode
+        Dim nType As TreeNode
         Dim nMake As TreeNode
         Dim nModel As TreeNode
         Dim nCode As TreeNode
@@ -95,34 +95,34 @@ Public Class fclsMacrosEdit
             ' the third is the model. The other branch leaves out the type level.
             For Each objCodeFile In Globals.g_objIRLibrary
                 boolFound = False
-                For Each nMake In tvwCodes.Nodes
-                    If nMake.Text = objCodeFile.TypeString Then
+                For Each nType In tvwCodes.Nodes
+                    If nType.Text = objCodeFile.TypeString Then
                         boolFound = True
                         Exit For
                     End If
                 Next
 
                 If Not boolFound Then
-                    nMake = tvwCodes.Nodes.Add(objCodeFile.TypeString)
+                    nType = tvwCodes.Nodes.Add(objCodeFile.TypeString)
                 End If
 
                 boolFound = False
-                For Each nView In nMake.Nodes
-                    If nView.Text = objCodeFile.Make Then
+                For Each nMake In nType.Nodes
+                    If nMake.Text = objCodeFile.Make Then
                         boolFound = True
                         Exit For
                     End If
                 Next
 
                 If Not boolFound Then
-                    nView = nMake.Nodes.Add(objCodeFile.Make)
+                    nMake = nType.Nodes.Add(objCodeFile.Make)
                 End If
 
-                nModel = nView.Nodes.Add(objCodeFile.Model)
+                nModel = nMake.Nodes.Add(objCodeFile.Model)
 
                 ' This remembers the model node that matches the source's make and model, so it
                 ' can be expanded and scrolled into view after the tree is filled.
-                If nView.Text = objSource.strMake And nModel.Text = objSource.strModel Then
+                If nMake.Text = objSource.strMake And nModel.Text = objSource.strModel Then
                     nSelNode = nModel
                 End If
 
@@ -353,9 +353,6 @@ Public Class fclsMacrosEdit
         Dim objCode As clsConfigData.clsCode
         Dim objCodesCode As clsConfigData.clsCode
         Dim i As Integer
-        Dim l As Integer
-        Dim iCur As Integer
-        Dim iTogPack As Integer
 
         If Not IsNothing(Me.tvwCodes.SelectedNode) Then
             If IsNothing(Me.tvwCodes.SelectedNode.Tag) Then Exit Sub
@@ -426,22 +423,22 @@ Public Class fclsMacrosEdit
 
                 If IsSomething(objTag.objCode.bytPacket2) Then
                     ReDim objCode.bytPacket2(objTag.objCode.bytPacket2.GetUpperBound(0))
-                    For l = 0 To objCode.bytPacket2.GetUpperBound(0)
-                        objCode.bytPacket2(l) = objTag.objCode.bytPacket2(l)
+                    For i = 0 To objCode.bytPacket2.GetUpperBound(0)
+                        objCode.bytPacket2(i) = objTag.objCode.bytPacket2(i)
                     Next
                 End If
 
                 If IsSomething(objTag.objCode.bytTogglePacket1) Then
                     ReDim objCode.bytTogglePacket1(objTag.objCode.bytTogglePacket1.GetUpperBound(0))
-                    For iCur = 0 To objCode.bytTogglePacket1.GetUpperBound(0)
-                        objCode.bytTogglePacket1(iCur) = objTag.objCode.bytTogglePacket1(iCur)
+                    For i = 0 To objCode.bytTogglePacket1.GetUpperBound(0)
+                        objCode.bytTogglePacket1(i) = objTag.objCode.bytTogglePacket1(i)
                     Next
                 End If
 
                 If IsSomething(objTag.objCode.bytTogglePacket2) Then
                     ReDim objCode.bytTogglePacket2(objTag.objCode.bytTogglePacket2.GetUpperBound(0))
-                    For iTogPack = 0 To objCode.bytTogglePacket2.GetUpperBound(0)
-                        objCode.bytTogglePacket2(iTogPack) = objTag.objCode.bytTogglePacket2(iTogPack)
+                    For i = 0 To objCode.bytTogglePacket2.GetUpperBound(0)
+                        objCode.bytTogglePacket2(i) = objTag.objCode.bytTogglePacket2(i)
                     Next
                 End If
 
