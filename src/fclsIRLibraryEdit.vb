@@ -186,7 +186,7 @@ Public Class fclsIRLibraryEdit
         Dim objIRCode2 As clsIRCodeFile.clsIRCode
         Dim fclsItem As fclsIRLibraryEditRecord
         Dim fclsCreate As fclsIRLibraryEditCreate
-        Dim lngDeadTime1, lngDeadTime2 As Int32
+        Dim intMatchCount1, intMatchCount2 As Int32
         Dim bytSave() As Byte
         Dim boolFound As Boolean
 
@@ -246,9 +246,9 @@ Public Class fclsIRLibraryEdit
                     ' objIRCode2 still refers to the matched code here because Exit For leaves the
                     ' loop variable on it; it is only read when boolFound is True.
                     If boolFound Then
-                        clsIRCodeFile.clsIRCode.ComparePacket(objIRCode.bytPacket1, objIRCode2.bytPacket1, lngDeadTime1)
-                        clsIRCodeFile.clsIRCode.ComparePacket(objIRCode.bytTogglePacket1, objIRCode2.bytPacket1, lngDeadTime2)
-                        If lngDeadTime2 > lngDeadTime1 Then 'shift all up one
+                        clsIRCodeFile.clsIRCode.ComparePacket(objIRCode.bytPacket1, objIRCode2.bytPacket1, intMatchCount1)
+                        clsIRCodeFile.clsIRCode.ComparePacket(objIRCode.bytTogglePacket1, objIRCode2.bytPacket1, intMatchCount2)
+                        If intMatchCount2 > intMatchCount1 Then 'shift all up one
                             bytSave = objIRCode.bytPacket1
                             objIRCode.bytPacket1 = objIRCode.bytTogglePacket1
                             objIRCode.bytTogglePacket1 = bytSave
@@ -387,9 +387,9 @@ Public Class fclsIRLibraryEdit
         End If
         If fclsCreate.ShowDialog(Me) = DialogResult.OK Then
             If objIRCodeFile.CodeType <> Globals.g_bytCodeType.NorlaNorNet Then
-                ' New IR codes start empty with key 255, which means no key as far as
+                ' New IR codes start empty with key Undefined (255), which means no key as far as
                 ' mnuKeyX_Click is concerned, and go straight into recording.
-                objIRCode = objIRCodeFile.AddCode(fclsCreate.cbxCode.Text, 0, 0, CType(255, Globals.g_bytDisplayPadKey))
+                objIRCode = objIRCodeFile.AddCode(fclsCreate.cbxCode.Text, 0, 0, Globals.g_bytDisplayPadKey.Undefined)
                 Record(objIRCode)
             Else
                 RefreshList(objIRCodeFile.AddCode(fclsCreate.cbxCode.Text, fclsCreate.txtNorlaNorNetString.Text))
@@ -663,7 +663,7 @@ Public Class fclsIRLibraryEdit
     Private Sub btnSubmit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSubmit.Click
         Dim errSend As Exception
         Dim warningWriter As StreamWriter
-        Dim fileSubmit As fclsSubmitIrLibrary
+        Dim fclsSubmit As fclsSubmitIrLibrary
         Dim strName, strCompany, strEmail, strDescription As String
         Dim objMsg As MailMessage
         Dim objFile As MailAttachment
@@ -681,23 +681,23 @@ Public Class fclsIRLibraryEdit
         strCompany = CStr(g_keyUser.GetValue("SubmitCompany", ""))
         strDescription = ""
 
-        fileSubmit = New fclsSubmitIrLibrary()
-        fileSubmit.txtLibrary.Text = objIRCodeFile.Make & "." & _
+        fclsSubmit = New fclsSubmitIrLibrary()
+        fclsSubmit.txtLibrary.Text = objIRCodeFile.Make & "." & _
                                        objIRCodeFile.Model
-        fileSubmit.txtEmailAddress.Text = strEmail
-        fileSubmit.txtName.Text = strName
-        fileSubmit.txtCompany.Text = strCompany
-        fileSubmit.txtDescription.Text = strDescription
-        If fileSubmit.ShowDialog(Me) = DialogResult.OK Then
+        fclsSubmit.txtEmailAddress.Text = strEmail
+        fclsSubmit.txtName.Text = strName
+        fclsSubmit.txtCompany.Text = strCompany
+        fclsSubmit.txtDescription.Text = strDescription
+        If fclsSubmit.ShowDialog(Me) = DialogResult.OK Then
             Me.Cursor = Cursors.WaitCursor
             strFileName = objIRCodeFile.FileName
             QualifyFileName(strFileName, Globals.g_intFileType.Library)
             objFile = New MailAttachment(strFileName, MailEncoding.Base64)
             objMsg = New MailMessage()
-            strEmail = fileSubmit.txtEmailAddress.Text
-            strName = fileSubmit.txtName.Text
-            strCompany = fileSubmit.txtCompany.Text
-            strDescription = fileSubmit.txtDescription.Text
+            strEmail = fclsSubmit.txtEmailAddress.Text
+            strName = fclsSubmit.txtName.Text
+            strCompany = fclsSubmit.txtCompany.Text
+            strDescription = fclsSubmit.txtDescription.Text
 
             'save any updated information
             g_keyUser.SetValue("SubmitEmail", strEmail)
