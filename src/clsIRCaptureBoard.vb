@@ -4,9 +4,9 @@ Public Class clsIRCaptureBoard
     Inherits clsExternalComm
 
     ''' <summary>
-    ''' 120 blocks of 128 bytes make 15360 bytes; BlockCount times BlockSize must equal this size.
+    ''' 120 blocks of 128 bytes make 15360 bytes.
     ''' </summary>
-    Public Const c_intLSIFFirmwareSize As Integer = 120 * 128
+    Public Const c_intLSIFFirmwareSize As Integer = c_intLSIFFirmwareBlockCount * c_intLSIFFirmwareBlockSize
     Public Const c_intLSIFFirmwareBlockSize As Integer = 128
     Public Const c_intLSIFFirmwareBlockCount As Integer = 120
 
@@ -811,7 +811,7 @@ Release:
 
         Dim I As Integer
         Dim J As Integer
-        Dim bytControll() As Byte
+        Dim bytControl() As Byte
         Dim dtmStartTime As Date
         Dim dtmStopTime As Date
 
@@ -821,7 +821,7 @@ Release:
         Dim bytBlock(c_intLSIFFirmwareSize) As Byte
         Dim intCRCCheck As Integer
         Dim frmPopup As fclsPopupInstructions
-        Dim fclsUpdate As fclsUpdateConcerto
+        Dim fclsU As fclsUpdateConcerto
 
         ' m_boolSkipFirmware is Shared, so once it is set, no instance offers an update again in
         ' this process.
@@ -865,7 +865,7 @@ Release:
                 frmPopup.Show()
             Else
                 m_intError = Send("CM&")
-                m_intError = Receive(bytControll, 2, 500)
+                m_intError = Receive(bytControl, 2, 500)
             End If
 
             m_intError = wsc32.SioBaud(m_intPort, wsc32.SioBaudRate.Baud38400)
@@ -894,9 +894,9 @@ Release:
             boolComplete = False
             Do
                 Application.DoEvents()
-                m_intError = Receive(bytControll, 1, 1)
+                m_intError = Receive(bytControl, 1, 1)
                 If m_intError = 1 Then
-                    If bytControll(0) = Asc(">") Then
+                    If bytControl(0) = Asc(">") Then
                         I += 1
                         If J > 10 And I >= 2 Or J < 5 Then
                             m_intError = Send(CByte(60))
@@ -911,11 +911,11 @@ Release:
                 bytReceive = {Asc("B"c), Asc("m"c), Asc("c"c), Asc("S"c), Asc("!"c)}
                 I = 0
                 Do
-                    m_intError = Receive(bytControll, 1, 100)
+                    m_intError = Receive(bytControl, 1, 100)
                     If m_intError = 1 Then
                         ' The five bytes must arrive in order. A mismatch restarts the match
                         ' without re-checking that byte.
-                        If bytControll(0) = bytReceive(I) Then
+                        If bytControl(0) = bytReceive(I) Then
                             I += 1
                         Else
                             I = 0
@@ -933,15 +933,15 @@ Release:
             Return False
         End If
 
-        fclsUpdate = New fclsUpdateConcerto
-        fclsUpdate.Text = "Learning Station Firmware Update"
-        fclsUpdate.Show()
+        fclsU = New fclsUpdateConcerto
+        fclsU.Text = "Learning Station Firmware Update"
+        fclsU.Show()
 
         dtmStopTime = Now.AddSeconds(120)
 
         For J = 0 To c_intLSIFFirmwareBlockCount - 1
             ' Example: block 60 of 120 shows 50 percent.
-            fclsUpdate.progStatus.Value = J * 100 \ c_intLSIFFirmwareBlockCount
+            fclsU.progStatus.Value = J * 100 \ c_intLSIFFirmwareBlockCount
             Do
                 m_intError = ClearIO()
                 If m_intError < 0 Then
@@ -976,7 +976,7 @@ Release:
                 End If
 
                 ' Only '!' accepts a block; any other reply or a timeout resends the same block.
-                m_intError = Receive(bytControll, 1, 1000)
+                m_intError = Receive(bytControl, 1, 1000)
 
                 If m_intError = wsc32.SioReturnCode.NoData Then
                     I = 0
@@ -984,7 +984,7 @@ Release:
                     ' up to 21 times, until something arrives.
                     Do
                         m_intError = Send(CByte(0))
-                        m_intError = Receive(bytControll, 1, 100)
+                        m_intError = Receive(bytControl, 1, 100)
                         I += 1
                     Loop While I <= 20 And m_intError = wsc32.SioReturnCode.NoData
                     ' Only version 55 failing on block 0 takes this path. The user is asked to
@@ -992,7 +992,7 @@ Release:
                     ' flag and gives up.
                     If m_intFirmwareVersion = 55 And J = 0 And m_intError = wsc32.SioReturnCode.NoData Then
                         frmPopup = New fclsPopupInstructions
-                        fclsUpdate.Close()
+                        fclsU.Close()
                         frmPopup.Text = "Updating Learning Station Firmware"
                         frmPopup.lblInstructions.Text = "Unable to update early firmware version." & vbCrLf & _
                             "Please contact NorlaNor technical support." & vbCrLf & vbCrLf & _
@@ -1007,9 +1007,9 @@ Release:
                         intCRCCheck = 0
                         Do
                             Application.DoEvents()
-                            m_intError = Receive(bytControll, 1, 1)
+                            m_intError = Receive(bytControl, 1, 1)
                             If m_intError = 1 Then
-                                If bytControll(0) = Asc(">") Then
+                                If bytControl(0) = Asc(">") Then
                                     I += 1
                                     If intCRCCheck > 10 And I >= 2 Or intCRCCheck < 5 Then
                                         boolComplete = True
@@ -1028,17 +1028,17 @@ Release:
                 ' with no limit.
                 If J = 0 And Now > dtmStopTime Then
                     MessageBox.Show("Error updating firmware.  Click OK to continue.", "Learning Station Firmware Update", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    fclsUpdate.Close()
+                    fclsU.Close()
                     Return False
                 End If
                 Application.DoEvents()
-            Loop Until m_intError = 1 AndAlso bytControll(0) = Asc("!")
+            Loop Until m_intError = 1 AndAlso bytControl(0) = Asc("!")
         Next J
 
         m_intError = Send(CByte(0))
         m_intError = Send(CByte(124))
 
-        fclsUpdate.Close()
+        fclsU.Close()
 
         m_intError = wsc32.SioBaud(m_intPort, wsc32.SioBaudRate.Baud9600)
         If m_intError < 0 Then
