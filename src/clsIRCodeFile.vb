@@ -265,12 +265,10 @@ Public Class clsIRCodeFile
     Private Function ReadInteger() As Integer
         Dim v1 As Byte
         Dim v2 As Byte
-        Dim v12 As Integer
 
         v1 = ReadByte()
         v2 = ReadByte()
-        v12 = v1 + (256 * v2)
-        Return v12
+        Return v1 + (256 * v2)
     End Function
 
     ''' <summary>
@@ -475,8 +473,6 @@ Public Class clsIRCodeFile
     ''' toggles, after the 4-byte trailers. A NorlaNorNet code uses 99 bytes.
     ''' </summary>
     Public Sub WriteCode(ByVal iCode As Integer)
-        Dim t1 As Byte
-        Dim t2 As Byte
         Dim v As Byte
 
         'Function name
@@ -522,8 +518,8 @@ Public Class clsIRCodeFile
             If m_bytToggle = g_bytCodeToggle.Yes Then
                 ' Toggle packet 1
                 If IsSomething(m_objIRCodes(iCode).bytTogglePacket1) Then
-                    For Each t1 In m_objIRCodes(iCode).bytTogglePacket1
-                        WriteByte(t1)
+                    For Each v In m_objIRCodes(iCode).bytTogglePacket1
+                        WriteByte(v)
                     Next
                 End If
                 WriteByte(&HFF)
@@ -532,8 +528,8 @@ Public Class clsIRCodeFile
 
                 ' Toggle packet 2
                 If IsSomething(m_objIRCodes(iCode).bytTogglePacket2) Then
-                    For Each t2 In m_objIRCodes(iCode).bytTogglePacket2
-                        WriteByte(t2)
+                    For Each v In m_objIRCodes(iCode).bytTogglePacket2
+                        WriteByte(v)
                     Next
                 End If
                 WriteByte(&HFF)
@@ -549,13 +545,13 @@ Public Class clsIRCodeFile
 
     Public Sub ReadCode(ByVal iCode As Integer)
         Dim iLen As Integer
-        Dim s As ArrayList
-        Dim iLast As Byte
-        Dim v As Byte
+        Dim objBytes As ArrayList
+        Dim bytLast As Byte
+        Dim bytPrevious As Byte
         Dim i As Integer
 
-        iLast = 0
-        s = New ArrayList
+        bytLast = 0
+        objBytes = New ArrayList
 
         'Function name
         m_objBinaryReader.BaseStream.Seek(m_offsetCodes + (iCode * m_offsetCodeLength), SeekOrigin.Begin)
@@ -578,46 +574,46 @@ Public Class clsIRCodeFile
         If m_bytCodeType = g_bytCodeType.Normal Then
             ' Standard IR Code
             ' Packet 1
-            s.Clear()
-            iLast = 0
-            ' A packet ends at the first pair of consecutive 255 bytes. v holds the previous byte,
-            ' and it starts at 0 so that a lone 255 in the first position cannot end the loop.
+            objBytes.Clear()
+            bytLast = 0
+            ' A packet ends at the first pair of consecutive 255 bytes. bytPrevious holds the previous
+            ' byte, and it starts at 0 so that a lone 255 in the first position cannot end the loop.
             Do
-                v = iLast
-                iLast = ReadByte
+                bytPrevious = bytLast
+                bytLast = ReadByte
                 If m_bytFileFormatMajor = 0 And m_bytFileFormatMinor = 1 Then
                     ' Conversion needed for 0.1 file
                     ' Expand count to units of 1/57600 seconds
-                    iLen = 4 * iLast
+                    iLen = 4 * bytLast
                     ' In a format 0.1 file each byte is a count in coarser units, so it is scaled
                     ' by 4. A 255 byte is still part of the end mark and is kept as is.
-                    If iLast = 255 Then
-                        s.Add(iLast)
+                    If bytLast = 255 Then
+                        objBytes.Add(bytLast)
                     ElseIf iLen > 254 Then
                         ' Defer expansion to packing
-                        s.Add(CByte(0))
+                        objBytes.Add(CByte(0))
                         ' This is the same three-byte escape that PackPacket writes: a 0 byte,
                         ' then the low byte, then the high byte. For example, a count of 100 gives
                         ' 400 = &H190, stored as 0, &H90, &H01. A count of 63 gives 252 and still
                         ' fits in one byte.
-                        s.Add(CByte(iLen And &HFF))
-                        s.Add(CByte((iLen >> 8) And &HFF))
+                        objBytes.Add(CByte(iLen And &HFF))
+                        objBytes.Add(CByte((iLen >> 8) And &HFF))
                     Else
-                        s.Add(CByte(iLen))
+                        objBytes.Add(CByte(iLen))
                     End If
                 Else
-                    s.Add(iLast)    ' No change 
+                    objBytes.Add(bytLast)    ' No change 
                 End If
-            Loop While (iLast <> 255) Or (v <> 255)
+            Loop While (bytLast <> 255) Or (bytPrevious <> 255)
             ' The list always holds the two end-mark bytes, so a count of 2 means the packet had
             ' no data. Otherwise the last two entries are dropped when the packet is copied.
-            If s.Count = 2 Then
+            If objBytes.Count = 2 Then
                 m_objIRCodes(iCode).bytPacket1 = Nothing
             Else
                 ' Copy non-empty IR packet 
-                ReDim m_objIRCodes(iCode).bytPacket1(0 To s.Count - 3)
-                For i = 0 To s.Count - 3   ' skip terminator and code size
-                    m_objIRCodes(iCode).bytPacket1(i) = CByte(s(i))
+                ReDim m_objIRCodes(iCode).bytPacket1(0 To objBytes.Count - 3)
+                For i = 0 To objBytes.Count - 3   ' skip terminator and code size
+                    m_objIRCodes(iCode).bytPacket1(i) = CByte(objBytes(i))
                 Next i
             End If
 
@@ -629,35 +625,35 @@ Public Class clsIRCodeFile
             End If
 
             ' Packet 2
-            s.Clear()
-            iLast = 0
+            objBytes.Clear()
+            bytLast = 0
             Do
-                v = iLast
-                iLast = ReadByte
+                bytPrevious = bytLast
+                bytLast = ReadByte
                 If m_bytFileFormatMajor = 0 And m_bytFileFormatMinor = 1 Then
                     ' No change needed for 0.2 files
                     ' Scale 0.1 count in units of 1/57600 seconds
-                    iLen = 4 * iLast
-                    If iLast = 255 Then
-                        s.Add(iLast)
+                    iLen = 4 * bytLast
+                    If bytLast = 255 Then
+                        objBytes.Add(bytLast)
                     ElseIf iLen > 254 Then
                         ' Defer expansion to packing
-                        s.Add(CByte(0))
-                        s.Add(CByte(iLen And &HFF))
-                        s.Add(CByte((iLen >> 8) And &HFF))
+                        objBytes.Add(CByte(0))
+                        objBytes.Add(CByte(iLen And &HFF))
+                        objBytes.Add(CByte((iLen >> 8) And &HFF))
                     Else
-                        s.Add(CByte(iLen))
+                        objBytes.Add(CByte(iLen))
                     End If
                 Else
-                    s.Add(iLast)    ' No change
+                    objBytes.Add(bytLast)    ' No change
                 End If
-            Loop While (iLast <> 255) Or (v <> 255)
-            If s.Count = 2 Then
+            Loop While (bytLast <> 255) Or (bytPrevious <> 255)
+            If objBytes.Count = 2 Then
                 m_objIRCodes(iCode).bytPacket2 = Nothing
             Else
-                ReDim m_objIRCodes(iCode).bytPacket2(0 To s.Count - 3)
-                For i = 0 To s.Count - 3   ' skip terminator and code size
-                    m_objIRCodes(iCode).bytPacket2(i) = CByte(s(i))
+                ReDim m_objIRCodes(iCode).bytPacket2(0 To objBytes.Count - 3)
+                For i = 0 To objBytes.Count - 3   ' skip terminator and code size
+                    m_objIRCodes(iCode).bytPacket2(i) = CByte(objBytes(i))
                 Next i
             End If
 
@@ -671,35 +667,35 @@ Public Class clsIRCodeFile
             ' Optional toggle packet
             If m_bytToggle = g_bytCodeToggle.Yes Then
                 ' Toggle packet 1
-                s.Clear()
-                iLast = 0
+                objBytes.Clear()
+                bytLast = 0
                 Do
-                    v = iLast
-                    iLast = ReadByte
+                    bytPrevious = bytLast
+                    bytLast = ReadByte
                     If m_bytFileFormatMajor = 0 And m_bytFileFormatMinor = 1 Then
                         ' Conversion needed for 0.1 file
                         ' Expand count to units of 1/57600 seconds
-                        iLen = 4 * iLast
-                        If iLast = 255 Then
-                            s.Add(iLast)
+                        iLen = 4 * bytLast
+                        If bytLast = 255 Then
+                            objBytes.Add(bytLast)
                         ElseIf iLen > 254 Then
                             ' Defer expansion to packing
-                            s.Add(CByte(0))
-                            s.Add(CByte(iLen And &HFF))
-                            s.Add(CByte((iLen >> 8) And &HFF))
+                            objBytes.Add(CByte(0))
+                            objBytes.Add(CByte(iLen And &HFF))
+                            objBytes.Add(CByte((iLen >> 8) And &HFF))
                         Else
-                            s.Add(CByte(iLen))
+                            objBytes.Add(CByte(iLen))
                         End If
                     Else
-                        s.Add(iLast)    ' No change
+                        objBytes.Add(bytLast)    ' No change
                     End If
-                Loop While (iLast <> 255) Or (v <> 255)
-                If s.Count = 2 Then
+                Loop While (bytLast <> 255) Or (bytPrevious <> 255)
+                If objBytes.Count = 2 Then
                     m_objIRCodes(iCode).bytTogglePacket1 = Nothing
                 Else
-                    ReDim m_objIRCodes(iCode).bytTogglePacket1(0 To s.Count - 3)
-                    For i = 0 To s.Count - 3   ' skip terminator and code size
-                        m_objIRCodes(iCode).bytTogglePacket1(i) = CByte(s(i))
+                    ReDim m_objIRCodes(iCode).bytTogglePacket1(0 To objBytes.Count - 3)
+                    For i = 0 To objBytes.Count - 3   ' skip terminator and code size
+                        m_objIRCodes(iCode).bytTogglePacket1(i) = CByte(objBytes(i))
                     Next i
                 End If
 
@@ -711,35 +707,35 @@ Public Class clsIRCodeFile
                 End If
 
                 ' Toggle packet 2
-                s.Clear()
-                iLast = 0
+                objBytes.Clear()
+                bytLast = 0
                 Do
-                    v = iLast
-                    iLast = ReadByte
+                    bytPrevious = bytLast
+                    bytLast = ReadByte
                     If m_bytFileFormatMajor = 0 And m_bytFileFormatMinor = 1 Then
                         ' Conversion needed for 0.1 file
                         ' Expand count to units of 1/57600 seconds
-                        iLen = 4 * iLast
-                        If iLast = 255 Then
-                            s.Add(iLast)
+                        iLen = 4 * bytLast
+                        If bytLast = 255 Then
+                            objBytes.Add(bytLast)
                         ElseIf iLen > 254 Then
                             ' Defer expansion to packing
-                            s.Add(CByte(0))
-                            s.Add(CByte(iLen And &HFF))
-                            s.Add(CByte((iLen >> 8) And &HFF))
+                            objBytes.Add(CByte(0))
+                            objBytes.Add(CByte(iLen And &HFF))
+                            objBytes.Add(CByte((iLen >> 8) And &HFF))
                         Else
-                            s.Add(CByte(iLen))
+                            objBytes.Add(CByte(iLen))
                         End If
                     Else
-                        s.Add(iLast)    ' No change
+                        objBytes.Add(bytLast)    ' No change
                     End If
-                Loop While (iLast <> 255) Or (v <> 255)
-                If s.Count = 2 Then
+                Loop While (bytLast <> 255) Or (bytPrevious <> 255)
+                If objBytes.Count = 2 Then
                     m_objIRCodes(iCode).bytTogglePacket2 = Nothing
                 Else
-                    ReDim m_objIRCodes(iCode).bytTogglePacket2(0 To s.Count - 3)
-                    For i = 0 To s.Count - 3   ' skip terminator and code size
-                        m_objIRCodes(iCode).bytTogglePacket2(i) = CByte(s(i))
+                    ReDim m_objIRCodes(iCode).bytTogglePacket2(0 To objBytes.Count - 3)
+                    For i = 0 To objBytes.Count - 3   ' skip terminator and code size
+                        m_objIRCodes(iCode).bytTogglePacket2(i) = CByte(objBytes(i))
                     Next i
                 End If
 
@@ -1008,10 +1004,8 @@ Public Class clsIRCodeFile
     ''' </summary>
     Public Function Copy(ByVal strMake As String, ByVal strModel As String) As Boolean
         Dim boolSuccess As Boolean
-        Dim strOldFileName As String
 
         If m_strMake <> strMake Or m_strModel <> strModel Then
-            strOldFileName = FileName
             m_strMake = strMake
             m_strModel = strModel
             m_strFileName = ""
@@ -1255,15 +1249,15 @@ Public Class clsIRCodeFile
             Get
                 Dim dC As Integer
                 Dim c As Integer
-                Dim bytPacket() As Integer
+                Dim intPacket() As Integer
                 Dim p As Integer
 
                 dC = 0
                 c = Me.bytRepeat
 
-                UnpackPacket(Me.bytPacket1, bytPacket)
-                If IsSomething(bytPacket) Then
-                    For Each p In bytPacket
+                UnpackPacket(Me.bytPacket1, intPacket)
+                If IsSomething(intPacket) Then
+                    For Each p In intPacket
                         dC += p
                     Next
                     dC += Me.intPacket1DeadTime
@@ -1273,9 +1267,9 @@ Public Class clsIRCodeFile
                     c += 1  'repeat irrelevant if first packet is empty
                 End If
 
-                UnpackPacket(Me.bytPacket2, bytPacket)
-                If IsSomething(bytPacket) Then
-                    For Each p In bytPacket
+                UnpackPacket(Me.bytPacket2, intPacket)
+                If IsSomething(intPacket) Then
+                    For Each p In intPacket
                         dC += (p * c)
                     Next
                     dC += Me.intPacket2DeadTime * Math.Max(c - 1, 0)  'No dead time after very last packet 2
@@ -1289,15 +1283,15 @@ Public Class clsIRCodeFile
             Get
                 Dim dC As Integer
                 Dim c As Integer
-                Dim bytPacket() As Integer
+                Dim intPacket() As Integer
                 Dim p As Integer
 
                 dC = 0
                 c = Me.bytRepeat
 
-                UnpackPacket(Me.bytTogglePacket1, bytPacket)
-                If IsSomething(bytPacket) Then
-                    For Each p In bytPacket
+                UnpackPacket(Me.bytTogglePacket1, intPacket)
+                If IsSomething(intPacket) Then
+                    For Each p In intPacket
                         dC += p
                     Next
                     dC += Me.intTogglePacket1DeadTime
@@ -1305,9 +1299,9 @@ Public Class clsIRCodeFile
                     c += 1  'repeat irrelevant if first packet is empty
                 End If
 
-                UnpackPacket(Me.bytTogglePacket2, bytPacket)
-                If IsSomething(bytPacket) Then
-                    For Each p In bytPacket
+                UnpackPacket(Me.bytTogglePacket2, intPacket)
+                If IsSomething(intPacket) Then
+                    For Each p In intPacket
                         dC += (p * c)
                     Next
                     dC += Me.intTogglePacket2DeadTime * Math.Max(c - 1, 0)  'No dead time after very last packet 2
@@ -1333,11 +1327,11 @@ Public Class clsIRCodeFile
         ''' always an escape. Values above 65535 lose their high bits.
         ''' </summary>
         Public Shared Sub PackPacket(ByVal intIn() As Integer, ByRef bytOut() As Byte)
-            Dim bytSize As Integer
-            Dim bytIndex As Integer
+            Dim intSize As Integer
+            Dim intIndex As Integer
             Dim i As Integer
 
-            bytSize = 0
+            intSize = 0
 
             If IsNothing(intIn) Then
                 bytOut = Nothing
@@ -1346,24 +1340,24 @@ Public Class clsIRCodeFile
 
             For i = 0 To intIn.GetUpperBound(0)
                 If intIn(i) > 254 Or intIn(i) = 0 Then
-                    bytSize += 3
+                    intSize += 3
                 Else
-                    bytSize += 1
+                    intSize += 1
                 End If
             Next
 
-            ReDim bytOut(0 To bytSize - 1)
-            bytIndex = 0
+            ReDim bytOut(0 To intSize - 1)
+            intIndex = 0
 
             For i = 0 To intIn.GetUpperBound(0)
                 If intIn(i) > 254 Or intIn(i) = 0 Then
-                    bytOut(bytIndex) = &H0
-                    bytOut(bytIndex + 1) = CByte(intIn(i) And &HFF)
-                    bytOut(bytIndex + 2) = CByte((intIn(i) >> 8) And &HFF)
-                    bytIndex += 3
+                    bytOut(intIndex) = &H0
+                    bytOut(intIndex + 1) = CByte(intIn(i) And &HFF)
+                    bytOut(intIndex + 2) = CByte((intIn(i) >> 8) And &HFF)
+                    intIndex += 3
                 Else
-                    bytOut(bytIndex) = CByte(intIn(i))
-                    bytIndex += 1
+                    bytOut(intIndex) = CByte(intIn(i))
+                    intIndex += 1
                 End If
             Next
         End Sub
@@ -1375,11 +1369,11 @@ Public Class clsIRCodeFile
         ''' sized.
         ''' </summary>
         Public Shared Sub UnpackPacket(ByVal bytIn() As Byte, ByRef intOut() As Integer)
-            Dim bytSize As Integer
-            Dim bytIndex As Integer
+            Dim intSize As Integer
+            Dim intIndex As Integer
             Dim i As Integer
 
-            bytSize = 0
+            intSize = 0
 
             If IsNothing(bytIn) Then
                 intOut = Nothing
@@ -1390,20 +1384,20 @@ Public Class clsIRCodeFile
                 If bytIn(i) = &H0 Then
                     i += 2
                 End If
-                bytSize += 1
+                intSize += 1
             Next
 
-            ReDim intOut(0 To bytSize - 1)
-            bytIndex = 0
+            ReDim intOut(0 To intSize - 1)
+            intIndex = 0
 
             For i = 0 To bytIn.GetUpperBound(0)
                 If bytIn(i) <> &H0 Then
-                    intOut(bytIndex) = bytIn(i)
+                    intOut(intIndex) = bytIn(i)
                 Else
-                    intOut(bytIndex) = bytIn(i + 1) + (CInt(bytIn(i + 2)) << 8)
+                    intOut(intIndex) = bytIn(i + 1) + (CInt(bytIn(i + 2)) << 8)
                     i += 2
                 End If
-                bytIndex += 1
+                intIndex += 1
             Next
         End Sub
 
@@ -1483,7 +1477,7 @@ Public Class clsIRCodeFile
             Dim iPacket1Length As Integer
             Dim iPacket2Length As Integer
             Dim i As Integer
-            Dim sngMicroSeconds As Double
+            Dim dblMicroSeconds As Double
             Dim intTemp() As Integer
 
             If IsNothing(intVal) OrElse (intVal.Length < 6) Then
@@ -1506,17 +1500,17 @@ Public Class clsIRCodeFile
             ' 4.
             iPacket1Length = (2 * intVal(2)) - 1
             iPacket2Length = (2 * intVal(3)) - 1
-            sngMicroSeconds = intVal(1) / 4145146.0
+            dblMicroSeconds = intVal(1) / 4145146.0
 
             If iPacket1Length > 0 Then
                 ReDim intTemp(0 To iPacket1Length - 1)
                 For i = 0 To iPacket1Length - 1
-                    intTemp(i) = CInt((intVal(i + 4) * sngMicroSeconds * 57600) + 0.5)
+                    intTemp(i) = CInt((intVal(i + 4) * dblMicroSeconds * 57600) + 0.5)
                 Next
 
                 PackPacket(intTemp, Me.bytPacket1)
 
-                Me.intPacket1DeadTime = CInt((intVal(iPacket1Length + 4) * sngMicroSeconds * 57600) + 0.5)
+                Me.intPacket1DeadTime = CInt((intVal(iPacket1Length + 4) * dblMicroSeconds * 57600) + 0.5)
             Else
                 Me.bytPacket1 = Nothing
                 Me.intPacket1DeadTime = 0
@@ -1527,12 +1521,12 @@ Public Class clsIRCodeFile
             If iPacket2Length > 0 Then
                 ReDim intTemp(0 To iPacket2Length - 1)
                 For i = 0 To iPacket2Length - 1
-                    intTemp(i) = CInt(intVal(i + iPacket1Length + 5) * sngMicroSeconds * 57600 + 0.5)
+                    intTemp(i) = CInt(intVal(i + iPacket1Length + 5) * dblMicroSeconds * 57600 + 0.5)
                 Next
 
                 PackPacket(intTemp, Me.bytPacket2)
 
-                Me.intPacket2DeadTime = CInt((intVal(iPacket2Length + iPacket1Length + 5) * sngMicroSeconds * 57600) + 0.5)
+                Me.intPacket2DeadTime = CInt((intVal(iPacket2Length + iPacket1Length + 5) * dblMicroSeconds * 57600) + 0.5)
             Else
                 Me.bytPacket2 = Nothing
                 Me.intPacket2DeadTime = 0
