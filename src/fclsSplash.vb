@@ -25,13 +25,13 @@ Public Class fclsSplash
                 lblHardware.Text = "Hardware Information" & vbCrLf & "  Concerto " & hardwareConcerto.Version & vbCrLf
                 hardwareConcerto.Close()
             End If
-            Dim hardwareIrCaptureBoad As New clsIRCaptureBoard
-            If hardwareIrCaptureBoad.Open Then
+            Dim hardwareIrCaptureBoard As New clsIRCaptureBoard
+            If hardwareIrCaptureBoard.Open Then
                 ' The heading is added only when the Concerto did not open; otherwise its line
                 ' already ends with a break.
                 If lblHardware.Text = "" Then lblHardware.Text = "Hardware Information" & vbCrLf
-                lblHardware.Text &= "  Learning Station " & hardwareIrCaptureBoad.Version
-                hardwareIrCaptureBoad.Close()
+                lblHardware.Text &= "  Learning Station " & hardwareIrCaptureBoard.Version
+                hardwareIrCaptureBoard.Close()
             End If
         End If
     End Sub
