@@ -97,7 +97,7 @@ Module xym32
         ''' port.
         ''' </summary>
         Idle
-        Runnint
+        Running
     End Enum
 
     '''============================================================================
@@ -125,7 +125,7 @@ Module xym32
         ''' Member names are matched by value, not by spelling, so they must keep their position in
         ''' this list.
         ''' </summary>
-        DrverCount
+        DriverCount
         Version
         Build
     End Enum
@@ -142,7 +142,7 @@ Module xym32
         ''' </summary>
         NAKRate = Asc("4")
         OEFChar = Asc("5")
-        StartupWiat = Asc("6")
+        StartupWait = Asc("6")
         OneSecond = Asc("7")
         ''' <summary>
         ''' FilesDir names a directory, so it carries a text value rather than an integer.
