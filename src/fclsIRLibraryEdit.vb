@@ -43,9 +43,9 @@ Public Class fclsIRLibraryEdit
 
         Dim objIRCode As clsIRCodeFile.clsIRCode
         Dim intSelected As Integer = -1
-        Dim lngOrder As Integer
+        Dim intOrder As Integer
         Dim objItem As ListViewItem
-        Dim lngVisibleFirst As Integer
+        Dim intVisibleFirst As Integer
         Dim structItemTag As structItemTag
 
         If IsSomething(obj) Then objIRCodeFile = obj
@@ -58,11 +58,11 @@ Public Class fclsIRLibraryEdit
         btnEdit.Enabled = Not objIRCodeFile.WriteProtected
 
         'figure out which row is currently at the top of the display.
-        lngVisibleFirst = 0
+        intVisibleFirst = 0
         If lvwEdit.Items.Count <> 0 Then
-            For lngVisibleFirst = 0 To lvwEdit.Items.Count - 1
-                If lvwEdit.Items(lngVisibleFirst) Is lvwEdit.TopItem Then Exit For
-            Next lngVisibleFirst
+            For intVisibleFirst = 0 To lvwEdit.Items.Count - 1
+                If lvwEdit.Items(intVisibleFirst) Is lvwEdit.TopItem Then Exit For
+            Next intVisibleFirst
         End If
 
         txtMake.Text = objIRCodeFile.Make
@@ -88,11 +88,11 @@ Public Class fclsIRLibraryEdit
         ' NorlaNorNet codes, so a default key always lands at SubItems(5) and a row has six
         ' sub-items only when a key is assigned.
         If objIRCodeFile.CodeCount <> 0 Then
-            lngOrder = 0
+            intOrder = 0
             With objIRCodeFile
                 For Each objIRCode In .IRCodes
-                    lngOrder = lngOrder + 1
-                    objItem = lvwEdit.Items.Add(CStr(lngOrder))
+                    intOrder = intOrder + 1
+                    objItem = lvwEdit.Items.Add(CStr(intOrder))
                     objItem.SubItems.Add(objIRCode.strFunction)
                     If Not objIRCode.IsEmpty() And _
                         objIRCodeFile.CodeType <> Globals.g_bytCodeType.NorlaNorNet Then
@@ -136,10 +136,10 @@ Public Class fclsIRLibraryEdit
                 lvwEdit.Items(intSelected).Selected = True
             End If
             'let's see if we need to scroll down to the correct row
-            If lngVisibleFirst <> 0 And Not lvwEdit.Items.Count = 0 Then
+            If intVisibleFirst <> 0 And Not lvwEdit.Items.Count = 0 Then
                 For Each objItem In lvwEdit.Items
                     objItem.EnsureVisible()
-                    If lvwEdit.Items(lngVisibleFirst) Is lvwEdit.TopItem Then Exit For
+                    If lvwEdit.Items(intVisibleFirst) Is lvwEdit.TopItem Then Exit For
                 Next objItem
             End If
             lvwEdit.Update()
@@ -599,7 +599,7 @@ Public Class fclsIRLibraryEdit
 
         Dim fclsItem As New fclsIRLibraryAdd
         Dim sngCarrier As Single
-        Dim lngType As Int32
+        Dim intTypeIndex As Int32
         Dim bytType As Globals.g_bytStandardComponentType
 
         fclsItem.cboMake.Text = objIRCodeFile.Make
@@ -633,13 +633,13 @@ Public Class fclsIRLibraryEdit
         If fclsItem.ShowDialog(Me) = DialogResult.OK Then
             'update file record values
             sngCarrier = Single.Parse(fclsItem.cboCarrier.Text)
-            lngType = Array.IndexOf(Globals.cg_strStandardComponentTypes, _
+            intTypeIndex = Array.IndexOf(Globals.cg_strStandardComponentTypes, _
                 fclsItem.cboType.Text, 1)
             'custom ones will always have position 0, so let's look for other matches
-            If lngType < 0 Then
+            If intTypeIndex < 0 Then
                 bytType = Globals.g_bytStandardComponentType.Custom
             Else
-                bytType = CType(lngType, Globals.g_bytStandardComponentType)
+                bytType = CType(intTypeIndex, Globals.g_bytStandardComponentType)
             End If
             objIRCodeFile.Rename(fclsItem.cboMake.Text, fclsItem.txtModel.Text)
             objIRCodeFile.Type = bytType
