@@ -224,7 +224,7 @@ Public Class fclsMacrosEdit
     ''' </summary>
     Private Sub FillCodeList(Optional ByVal iSel As Integer = -1)
         Dim i As Integer
-        Dim iTemp As Integer = -1
+        Dim iSelect As Integer = -1
         Dim iTop As Integer = 0
         Dim fTotal As Single = 0
         Dim objCode As clsConfigData.clsCode
@@ -233,13 +233,13 @@ Public Class fclsMacrosEdit
 
 
         If (Globals.IsSomething(lvwEdit.SelectedIndices) AndAlso lvwEdit.SelectedIndices.Count <> 0) Then
-            iTemp = Me.lvwEdit.SelectedIndices.Item(0)
+            iSelect = Me.lvwEdit.SelectedIndices.Item(0)
         End If
 
         ' An explicit iSel takes precedence over the current selection. This is how Up and Down
         ' keep the moved item selected.
         If (iSel <> -1) Then
-            iTemp = iSel
+            iSelect = iSel
         End If
 
         If (lvwEdit.Items.Count <> 0) Then
@@ -290,11 +290,11 @@ Public Class fclsMacrosEdit
             Next
             Me.txtTotalDuration.Text = fTotal.ToString("##0.000")
 
-            If (iTemp <> -1) Then
+            If (iSelect <> -1) Then
                 ' After a delete the old selection index can be past the end, so it is clamped to
                 ' the last row.
-                If (iTemp >= Me.lvwEdit.Items.Count) Then iTemp = Me.lvwEdit.Items.Count - 1
-                Me.lvwEdit.Items(iTemp).Selected = True
+                If (iSelect >= Me.lvwEdit.Items.Count) Then iSelect = Me.lvwEdit.Items.Count - 1
+                Me.lvwEdit.Items(iSelect).Selected = True
             End If
 
             ' This scrolls item by item until the saved top index is the top row again, which
