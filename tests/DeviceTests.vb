@@ -1,5 +1,6 @@
 ''' <summary>
-''' Jobs 4, 7, 8, 12, 15, 17 and 20, against the device stand-in on TCP ports where the wsc32
+''' Retrieve, Update System, the About box, recording and testing codes and macros, and the
+''' Learning Station firmware update, against the device stand-in on TCP ports where the wsc32
 ''' stand-in's COMn variables point.
 ''' </summary>
 Public Class DeviceTests

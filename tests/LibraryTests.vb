@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 5, 6 and 9: the IR Library tab, editing a library file, and submitting one by e-mail.
+''' The IR Library tab, editing a library file, and submitting one by e-mail.
 ''' </summary>
 Public Class LibraryTests
 

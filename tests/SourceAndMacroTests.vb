@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 10 and 11: the Sources tab and the Macros tab.
+''' The Sources tab and the Macros tab.
 ''' </summary>
 Public Class SourceAndMacroTests
 

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Jobs 1 to 3: the start, opening or creating a configuration, Save and Save As, and the image
-''' round trip they rest on.
+''' The start, opening or creating a configuration, Save and Save As, and the image round trip
+''' they rest on.
 ''' </summary>
 Public Class StartAndFileTests
 

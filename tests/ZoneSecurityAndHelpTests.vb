@@ -1,5 +1,6 @@
 ''' <summary>
-''' Jobs 13, 14, 16, 18 and 19, and the firmware images every saved configuration carries.
+''' The Zones and Security Key tabs, Print Summary, the Help menu, and the firmware images every
+''' saved configuration carries.
 ''' </summary>
 Public Class ZoneSecurityAndHelpTests
 
