@@ -346,7 +346,7 @@ Public Class clsIRCodeFile
     Public Sub WriteSignature()
         Dim v As Byte
 
-        m_objBinaryWriter.Seek(0, SeekOrigin.Begin)
+        m_objBinaryWriter.Seek(m_offsetSignature, SeekOrigin.Begin)
         For Each v In m_bytSignature
             WriteByte(v)
         Next
@@ -357,7 +357,7 @@ Public Class clsIRCodeFile
     Public Sub ReadSignature()
         Dim i As Integer
 
-        m_objBinaryReader.BaseStream.Seek(0, SeekOrigin.Begin)
+        m_objBinaryReader.BaseStream.Seek(m_offsetSignature, SeekOrigin.Begin)
         For i = 0 To 3
             m_bytSignature(i) = ReadByte()
         Next
